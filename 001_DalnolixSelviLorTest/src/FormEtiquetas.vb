@@ -181,7 +181,7 @@ Partial Friend Class FormEtiquetas
         ''' </summary>
         Private Function FrecCtConUnidadToString(ByVal Unidad As Enums.EFrecCtUnidad, ByVal Frecuencia As Single) As String
             Select Case Unidad
-                Case Enums.EFrecCtUnidad.RPM
+                Case Enums.EFrecCtUnidad.Cpm
                     Return (Frecuencia * 60).ToString("F0") & " cpm"
                 Case Enums.EFrecCtUnidad.Hz
                     Return Frecuencia.ToString("F2") & " Hz"

@@ -1,6 +1,6 @@
 Option Strict Off
 Option Explicit On 
-Imports Dalnolix.SelviLor.Test.BvService
+Imports Dalnolix.SelviLor.BvService
 Imports Dalnolix.SelviLor.Test.BVTestService
 Imports Dalnolix.SelviLor.Test.Entitys.Enums
 
@@ -182,17 +182,17 @@ Partial Public Class FormMain
         End If
     End Sub
     Private Sub BVSer_DOnDisconnected(ByVal Causa As ECausaDes)
-        If Causa = ECausaDes.NoIniciado Then
+        If Causa = ECausaDes.EBVInit Then
             MsgBox("No se puede iniciar el SelviLor", MsgBoxStyle.Critical, "SelviLor Test")
-        ElseIf Causa = ECausaDes.Usuario Then
+        ElseIf Causa = ECausaDes.UserDisconect Then
             MsgBox("El SelviLor se ha desconectado", MsgBoxStyle.Critical, "SelviLor Test")
-        ElseIf Causa = ECausaDes.Invalidada Then
+        ElseIf Causa = ECausaDes.ECxRemoto Then
             MsgBox("El SelviLor no responde a la conexión," & System.Environment.NewLine & _
                    "compruebe que el equipo se encuentre en standby", MsgBoxStyle.Exclamation, "SelviLor Test")
-        ElseIf Causa = ECausaDes.NoRadio Then
+        ElseIf Causa = ECausaDes.ECxLocal Then
             MsgBox("La Pc no puede iniciar la conexión," & System.Environment.NewLine & _
                    "compruebe que la Radio BlueTooth este disponible", MsgBoxStyle.Exclamation, "SelviLor Test")
-        ElseIf Causa = ECausaDes.ErrSistema Then
+        ElseIf Causa = ECausaDes.ESystem Then
             MsgBox("Error de sistema", MsgBoxStyle.Critical, "SelviLor Test")
         End If
         ' Every disconnect cause, including ones with no message, returns the UI to the idle
@@ -247,21 +247,21 @@ Partial Public Class FormMain
         BVSer.AclLen1 = 0
         BVSer.AclLen2 = 0
         BVSer.AclLen3 = 0
-        BVSer.AclFs1 = Fs.F24KHz
-        BVSer.AclFs2 = Fs.F24KHz
-        BVSer.AclFs3 = Fs.F24KHz
+        BVSer.AclFs1 = Fs.Fs_24k
+        BVSer.AclFs2 = Fs.Fs_24k
+        BVSer.AclFs3 = Fs.Fs_24k
         BVSer.VelLen1 = 0
         BVSer.VelLen2 = 0
         BVSer.VelLen3 = 0
-        BVSer.VelFs1 = Fs.F24KHz
-        BVSer.VelFs2 = Fs.F24KHz
-        BVSer.VelFs3 = Fs.F24KHz
+        BVSer.VelFs1 = Fs.Fs_24k
+        BVSer.VelFs2 = Fs.Fs_24k
+        BVSer.VelFs3 = Fs.Fs_24k
         BVSer.EnvLen1 = 0
         BVSer.EnvLen2 = 0
         BVSer.EnvLen3 = 0
-        BVSer.EnvFs1 = Fs.F24KHz
-        BVSer.EnvFs2 = Fs.F24KHz
-        BVSer.EnvFs3 = Fs.F24KHz
+        BVSer.EnvFs1 = Fs.Fs_24k
+        BVSer.EnvFs2 = Fs.Fs_24k
+        BVSer.EnvFs3 = Fs.Fs_24k
         If Me.CB_Anl.SelectedIndex = 0 Then
             CantMuestras = Me.GetCantMuestras(CB_Lineas.SelectedIndex)
             ' The sample rate halves for each index step: index 0 gives 24000 and index 3 gives
@@ -407,22 +407,22 @@ Partial Public Class FormMain
     End Function
     Private Function GetFs(ByVal Value As Single) As Fs
         ' Select Case on a Single compares exactly, so any value outside the listed rates falls
-        ' through to F375Hz.
+        ' through to Fs_375.
         Select Case Value
             Case 24000S
-                Return Fs.F24KHz
+                Return Fs.Fs_24k
             Case 12000S
-                Return Fs.F12KHz
+                Return Fs.Fs_12k
             Case 6000S
-                Return Fs.F6KHz
+                Return Fs.Fs_6k
             Case 3000S
-                Return Fs.F3KHz
+                Return Fs.Fs_3k
             Case 1500S
-                Return Fs.F1500Hz
+                Return Fs.Fs_1k5
             Case 750S
-                Return Fs.F750Hz
+                Return Fs.Fs_750
             Case Else
-                Return Fs.F375Hz
+                Return Fs.Fs_375
         End Select
     End Function
     Private Function GetVentanaFromIndex(ByVal index As Integer) As Dsp.EVentana

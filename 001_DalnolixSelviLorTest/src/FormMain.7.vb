@@ -806,8 +806,8 @@ Partial Public Class FormMain
             Me.m_Etq = Value
 
         End Sub
-        Public Overloads Function GetFrecuencia(ByVal RpmValida As Boolean, ByVal Rpm As Single) As Single
-            If Me.m_Etq.Unidad = Enums.EFrecCtUnidad.[Of] Then
+        Public Overrides Function GetFrecuencia(ByVal RpmValida As Boolean, ByVal Rpm As Single) As Single
+            If Me.m_Etq.Unidad = Enums.EFrecCtUnidad.X Then
                 If Not RpmValida Then
                     ' Without a valid speed an order label has no frequency; -1 is returned
                     ' instead, so callers must treat a negative result as not placeable.
@@ -821,13 +821,13 @@ Partial Public Class FormMain
             End If
         End Function
 
-        Public ReadOnly Property Nombre() As String
+        Public Overrides ReadOnly Property Nombre() As String
             Get
                 Return Me.m_Etq.Nombre
             End Get
         End Property
 
-        Public Property Valor() As Single
+        Public Overrides Property Valor() As Single
             Get
                 Return Me.m_Valor
             End Get

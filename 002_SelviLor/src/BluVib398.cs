@@ -16,39 +16,50 @@ internal enum _tagFilterType
 
 internal static unsafe partial class Module
 {
+    [DllImport("msvcrt")]
     [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)]
     [SuppressUnmanagedCodeSecurity]
     public static extern sbyte* strncpy(sbyte* p0, sbyte* p1, uint p2);
+    [DllImport("msvcrt")]
     [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)]
     [SuppressUnmanagedCodeSecurity]
     public static extern int fclose(_iobuf* p0);
+    [DllImport("msvcrt")]
     [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)]
     [SuppressUnmanagedCodeSecurity]
     public static extern uint fwrite(void* p0, uint p1, uint p2, _iobuf* p3);
+    [DllImport("msvcrt")]
     [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)]
     [SuppressUnmanagedCodeSecurity]
     public static extern _iobuf* fopen(sbyte* p0, sbyte* p1);
+    [DllImport("msvcrt")]
     [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)]
     [SuppressUnmanagedCodeSecurity]
     public static extern int strcmp(sbyte* p0, sbyte* p1);
+    [DllImport("msvcrt")]
     [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)]
     [SuppressUnmanagedCodeSecurity]
     public static extern uint fread(void* p0, uint p1, uint p2, _iobuf* p3);
+    [DllImport("kernel32.dll")]
     [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)]
     [SuppressUnmanagedCodeSecurity]
     public static extern int CloseHandle(void* p0);
+    [DllImport("kernel32.dll")]
     [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)]
     [SuppressUnmanagedCodeSecurity]
     public static extern int SetEvent(void* p0);
+    [DllImport("kernel32.dll")]
     [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)]
     [SuppressUnmanagedCodeSecurity]
     public static extern uint WaitForSingleObject(void* p0, uint p1);
     [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)]
     [SuppressUnmanagedCodeSecurity]
     public static extern uint SignalObjectAndWait(void* p0, void* p1, uint p2, int p3);
+    [DllImport("kernel32.dll")]
     [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)]
     [SuppressUnmanagedCodeSecurity]
     public static extern void Sleep(uint p0);
+    [DllImport("kernel32.dll")]
     [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)]
     [SuppressUnmanagedCodeSecurity]
     public static extern uint GetTickCount();
@@ -58,81 +69,105 @@ internal static unsafe partial class Module
     [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)]
     [SuppressUnmanagedCodeSecurity]
     public static extern void* CreateWaitableTimerA(_SECURITY_ATTRIBUTES* p0, int p1, sbyte* p2);
+    [DllImport("kernel32.dll")]
     [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)]
     [SuppressUnmanagedCodeSecurity]
     public static extern void* CreateEventA(_SECURITY_ATTRIBUTES* p0, int p1, int p2, sbyte* p3);
     [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)]
     [SuppressUnmanagedCodeSecurity]
     public static extern void* @new(uint p0);
+    [DllImport("msvcrt")]
     [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)]
     [SuppressUnmanagedCodeSecurity]
     public static extern void free(void* p0);
+    [DllImport("msvcrt")]
     [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)]
     [SuppressUnmanagedCodeSecurity]
     public static extern void* calloc(uint p0, uint p1);
+    [DllImport("msvcrt")]
     [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)]
     [SuppressUnmanagedCodeSecurity]
     public static extern int strncmp(sbyte* p0, sbyte* p1, uint p2);
+    [DllImport("ws2_32.dll")]
     [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)]
     [SuppressUnmanagedCodeSecurity]
     public static extern int WSAStartup(ushort p0, WSAData* p1);
+    [DllImport("kernel32.dll")]
     [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)]
     [SuppressUnmanagedCodeSecurity]
     public static extern void InitializeCriticalSection(_RTL_CRITICAL_SECTION* p0);
+    [DllImport("ws2_32.dll")]
     [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)]
     [SuppressUnmanagedCodeSecurity]
     public static extern int closesocket(uint p0);
+    [DllImport("kernel32.dll")]
     [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)]
     [SuppressUnmanagedCodeSecurity]
     public static extern void DeleteCriticalSection(_RTL_CRITICAL_SECTION* p0);
+    [DllImport("bthprops.cpl")]
     [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)]
     [SuppressUnmanagedCodeSecurity]
     public static extern int BluetoothFindRadioClose(void* p0);
+    [DllImport("bthprops.cpl")]
     [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)]
     [SuppressUnmanagedCodeSecurity]
     public static extern int BluetoothFindNextRadio(void* p0, void** p1);
+    [DllImport("bthprops.cpl")]
     [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)]
     [SuppressUnmanagedCodeSecurity]
     public static extern int BluetoothFindDeviceClose(void* p0);
+    [DllImport("bthprops.cpl")]
     [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)]
     [SuppressUnmanagedCodeSecurity]
     public static extern int BluetoothFindNextDevice(void* p0, _BLUETOOTH_DEVICE_INFO* p1);
     [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)]
     [SuppressUnmanagedCodeSecurity]
     public static extern ushort* wcsncpy(ushort* p0, ushort* p1, uint p2);
+    [DllImport("bthprops.cpl")]
     [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)]
     [SuppressUnmanagedCodeSecurity]
     public static extern void* BluetoothFindFirstDevice(_BLUETOOTH_DEVICE_SEARCH_PARAMS* p0, _BLUETOOTH_DEVICE_INFO* p1);
+    [DllImport("bthprops.cpl")]
     [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)]
     [SuppressUnmanagedCodeSecurity]
     public static extern void* BluetoothFindFirstRadio(_BLUETOOTH_FIND_RADIO_PARAMS* p0, void** p1);
+    [DllImport("ws2_32.dll")]
     [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)]
     [SuppressUnmanagedCodeSecurity]
     public static extern int select(int p0, fd_set* p1, fd_set* p2, fd_set* p3, timeval* p4);
+    [DllImport("ws2_32.dll")]
     [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)]
     [SuppressUnmanagedCodeSecurity]
     public static extern int WSAGetLastError();
+    [DllImport("ws2_32.dll")]
     [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)]
     [SuppressUnmanagedCodeSecurity]
     public static extern int connect(uint p0, sockaddr* p1, int p2);
+    [DllImport("ws2_32.dll")]
     [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)]
     [SuppressUnmanagedCodeSecurity]
     public static extern int setsockopt(uint p0, int p1, int p2, sbyte* p3, int p4);
+    [DllImport("ws2_32.dll")]
     [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)]
     [SuppressUnmanagedCodeSecurity]
     public static extern int ioctlsocket(uint p0, int p1, uint* p2);
+    [DllImport("ws2_32.dll")]
     [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)]
     [SuppressUnmanagedCodeSecurity]
     public static extern uint socket(int p0, int p1, int p2);
+    [DllImport("ws2_32.dll")]
     [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)]
     [SuppressUnmanagedCodeSecurity]
     public static extern int recv(uint p0, sbyte* p1, int p2, int p3);
+    [DllImport("kernel32.dll")]
     [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)]
     [SuppressUnmanagedCodeSecurity]
     public static extern void LeaveCriticalSection(_RTL_CRITICAL_SECTION* p0);
+    [DllImport("kernel32.dll")]
     [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)]
     [SuppressUnmanagedCodeSecurity]
     public static extern void EnterCriticalSection(_RTL_CRITICAL_SECTION* p0);
+    [DllImport("ws2_32.dll")]
     [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)]
     [SuppressUnmanagedCodeSecurity]
     public static extern int send(uint p0, sbyte* p1, int p2, int p3);
@@ -237,7 +272,7 @@ internal static unsafe partial class Module
         uint cantidad = (uint)Cantidad;
         // Each sample is 3 bytes on the wire, so the transfer length is Cantidad * 3. That length
         // is cast to ushort, so a large Cantidad wraps.
-        if (!Module.RwmRead((RWM*)((IntPtr)master + 88), (void*)(*(int*)((IntPtr)master + 2348)), num2, (ushort)(cantidad * 3u)))
+        if (!Module.RwmRead((RWM*)((IntPtr)master + 88), (void*)(*(IntPtr*)((IntPtr)master + 2348)), num2, (ushort)(cantidad * 3u)))
         {
             return false;
         }
@@ -270,7 +305,7 @@ internal static unsafe partial class Module
             uint num6 = cantidad;
             do
             {
-                *ptr = (float)Module.word2long((U24*)(num5 + *(int*)((IntPtr)master + 2348))) * num4;
+                *ptr = (float)Module.word2long((U24*)(*(IntPtr*)((IntPtr)master + 2348) + num5)) * num4;
                 // Steps 3 bytes in the raw buffer and one float in the output for each sample.
                 num5 += 3;
                 ptr += 4 / sizeof(float);

@@ -1,5 +1,5 @@
 using System;
-using BV.Test.Entitys;
+using Dalnolix.SelviLor.Test.Entitys;
 
 namespace Dalnolix.SelviLor
 {
@@ -607,19 +607,19 @@ namespace Dalnolix.SelviLor
 			// This uses the same idle gate as FDOMedir, but with the connection finish event.
 			// Address and timeout are stored before the worker is signalled, so the worker reads
 			// the new values.
-			if (V5BV7_dll.WaitForSingleObject(this.m_FinishEvent, 0u) != 0u)
+			if (Module.WaitForSingleObject(this.m_FinishEvent, 0u) != 0u)
 			{
 				return false;
 			}
 			this.m_BTAddr = Addr;
 			this.m_TimeOut = TimeOut;
-			V5BV7_dll.SetEvent(this.m_StartEvent);
+			Module.SetEvent(this.m_StartEvent);
 			return true;
 		}
 
 		public unsafe bool FDOMedir()
 		{
-			if (V5BV7_dll.WaitForSingleObject(this.m_FdoFinishEvent, 0u) != 0u)
+			if (Module.WaitForSingleObject(this.m_FdoFinishEvent, 0u) != 0u)
 			{
 				return false;
 			}
@@ -685,12 +685,12 @@ namespace Dalnolix.SelviLor
 					// The stop flag must be cleared before the worker is signalled. A stop
 					// requested for an earlier capture would otherwise carry over.
 					this.m_FdoStop = false;
-					V5BV7_dll.SetEvent(this.m_FdoStartEvent);
+					Module.SetEvent(this.m_FdoStartEvent);
 					return true;
 				}
 				// The finish event is signalled again because no capture was started. A later call
 				// would otherwise be refused as busy.
-				V5BV7_dll.SetEvent(this.m_FdoFinishEvent);
+				Module.SetEvent(this.m_FdoFinishEvent);
 				return false;
 			}
 		}
@@ -795,12 +795,12 @@ namespace Dalnolix.SelviLor
 		{
 			// This is the capture worker loop. It waits with no timeout and runs one capture per
 			// start signal. Any wait result other than 0 ends the loop and the thread.
-			while (V5BV7_dll.WaitForSingleObject(this.m_FdoStartEvent, uint.MaxValue) == 0u)
+			while (Module.WaitForSingleObject(this.m_FdoStartEvent, uint.MaxValue) == 0u)
 			{
 				bool FdoMedMotOk = this.FdoMedirMotor();
 				// The finish event is set before OnFdoFinish is raised. A handler can then start
 				// the next capture with FDOMedir without being refused.
-				V5BV7_dll.SetEvent(this.m_FdoFinishEvent);
+				Module.SetEvent(this.m_FdoFinishEvent);
 				this.raise_OnFdoFinish(FdoMedMotOk);
 			}
 		}

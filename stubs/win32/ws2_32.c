@@ -1,0 +1,301 @@
+/* Stand-in for the Windows ws2_32.dll (Winsock) on Mono/Linux: real socket I/O on Linux sockets, with the
+   Windows constants, the x64 fd_set layout and per-thread WSAGetLastError. An RFCOMM (AF_BTH) socket is a
+   TCP socket here: connecting it to a Bluetooth address goes to the loopback TCP port that the analyser
+   stand-in with that address registered in the radio directory (see bthprops.c).
+   The functions whose names libc also has are exported as ws_<name>; the .config dllmaps point the Windows
+   names to them. */
+#define _GNU_SOURCE
+#include "handles.h"
+#include <arpa/inet.h>
+#include <errno.h>
+#include <fcntl.h>
+#include <netinet/in.h>
+#include <netinet/tcp.h>
+#include <stdint.h>
+#include <stdio.h>
+#include <stdlib.h>
+#include <string.h>
+#include <sys/ioctl.h>
+#include <sys/select.h>
+#include <sys/socket.h>
+#include <unistd.h>
+
+#define AF_BTH 32
+#define INVALID_SOCKET 0xFFFFFFFFu
+#define SOCKET_ERROR (-1)
+#define WSOL_SOCKET 0xFFFF
+#define WSO_KEEPALIVE 0x0008
+#define WSO_SNDBUF 0x1001
+#define WSO_RCVBUF 0x1002
+#define WSO_SNDTIMEO 0x1005
+#define WSO_RCVTIMEO 0x1006
+#define WSOL_RFCOMM 0x03
+#define WFIONBIO ((int)0x8004667E)
+#define WFIONREAD ((int)0x4004667F)
+#define WSAEINTR 10004
+#define WSAEBADF 10009
+#define WSAEFAULT 10014
+#define WSAEINVAL 10022
+#define WSAEWOULDBLOCK 10035
+#define WSAEALREADY 10037
+#define WSAENOTSOCK 10038
+#define WSAENOPROTOOPT 10042
+#define WSAEAFNOSUPPORT 10047
+#define WSAENETDOWN 10050
+#define WSAENETUNREACH 10051
+#define WSAECONNABORTED 10053
+#define WSAECONNRESET 10054
+#define WSAENOBUFS 10055
+#define WSAEISCONN 10056
+#define WSAENOTCONN 10057
+#define WSAETIMEDOUT 10060
+#define WSAECONNREFUSED 10061
+#define WSAEHOSTUNREACH 10065
+
+
+static __thread int last_error;
+static unsigned char is_socket[65536];   /* fds created by socket(): only those are closed or used */
+
+static int fail(int wsa)
+{
+    last_error = wsa;
+    return SOCKET_ERROR;
+}
+
+static int fail_errno(void)
+{
+    switch (errno) {
+    case EAGAIN: case EINPROGRESS: return fail(WSAEWOULDBLOCK);
+    case EALREADY: return fail(WSAEALREADY);
+    case EINTR: return fail(WSAEINTR);
+    case EBADF: case ENOTSOCK: return fail(WSAENOTSOCK);
+    case EFAULT: return fail(WSAEFAULT);
+    case ENOPROTOOPT: return fail(WSAENOPROTOOPT);
+    case ENETUNREACH: return fail(WSAENETUNREACH);
+    case EHOSTUNREACH: return fail(WSAEHOSTUNREACH);
+    case ECONNREFUSED: return fail(WSAECONNREFUSED);
+    case ECONNRESET: return fail(WSAECONNRESET);
+    case EPIPE: case ECONNABORTED: return fail(WSAECONNABORTED);
+    case ENOTCONN: return fail(WSAENOTCONN);
+    case EISCONN: return fail(WSAEISCONN);
+    case ETIMEDOUT: return fail(WSAETIMEDOUT);
+    case ENOBUFS: case ENOMEM: case EMFILE: return fail(WSAENOBUFS);
+    default: return fail(WSAEINVAL);
+    }
+}
+
+/* A blocking socket that gives up after SO_RCVTIMEO/SO_SNDTIMEO fails with WSAETIMEDOUT on Windows. */
+static int fail_io(int fd)
+{
+    if (errno == EAGAIN && !(fcntl(fd, F_GETFL) & O_NONBLOCK))
+        return fail(WSAETIMEDOUT);
+    return fail_errno();
+}
+
+static int sock(uint32_t s)
+{
+    return s < sizeof is_socket && is_socket[s] ? (int)s : -1;
+}
+
+int WSAGetLastError(void) { return last_error; }
+
+/* Fills WSADATA in its x64 layout: versions and counters, vendor pointer at 8, strings at 16 and 273. */
+int WSAStartup(uint16_t version, unsigned char *data)
+{
+    if (!data)
+        return WSAEFAULT;
+    memset(data, 0, 408);
+    memcpy(data, &version, 2);
+    uint16_t high = 0x0202;
+    memcpy(data + 2, &high, 2);
+    strcpy((char *)data + 16, "WinSock 2.0");
+    strcpy((char *)data + 273, "Running");
+    return 0;
+}
+
+uint32_t ws_socket(int af, int type, int protocol)
+{
+    (void)protocol;
+    if (af != AF_BTH && af != AF_INET)
+        return fail(WSAEAFNOSUPPORT), INVALID_SOCKET;
+    int fd = socket(AF_INET, type == 1 ? SOCK_STREAM : type == 2 ? SOCK_DGRAM : type, 0);
+    if (fd < 0)
+        return fail_errno(), INVALID_SOCKET;
+    if (fd >= (int)sizeof is_socket) {
+        close(fd);
+        return fail(WSAENOBUFS), INVALID_SOCKET;
+    }
+    is_socket[fd] = 1;
+    return (uint32_t)fd;
+}
+
+int closesocket(uint32_t s)
+{
+    int fd = sock(s);
+    if (fd < 0)
+        return fail(WSAENOTSOCK);
+    is_socket[fd] = 0;
+    return close(fd) ? fail_errno() : 0;
+}
+
+/* SOCKADDR_BTH: family, then the 64-bit btAddr, at offset 2 in the packed 30-byte layout of ws2bth.h or
+   at offset 8 when the caller laid it out without packing (40 bytes). */
+int ws_connect(uint32_t s, const unsigned char *name, int namelen)
+{
+    int fd = sock(s);
+    struct sockaddr_in in = { .sin_family = AF_INET };
+    uint16_t family;
+    if (fd < 0)
+        return fail(WSAENOTSOCK);
+    if (!name || namelen < 16)
+        return fail(WSAEFAULT);
+    memcpy(&family, name, 2);
+    if (family == AF_BTH) {
+        uint64_t addr;
+        if (namelen < 30)
+            return fail(WSAEFAULT);
+        memcpy(&addr, name + (namelen >= 40 ? 8 : 2), 8);
+        int port = bth_port(addr & 0xFFFFFFFFFFFFull);
+        if (port == -2)
+            return fail(WSAENETDOWN);       /* no radio */
+        if (port < 0)
+            return fail(WSAETIMEDOUT);      /* nobody with that address in range */
+        in.sin_port = htons(port);
+        in.sin_addr.s_addr = htonl(INADDR_LOOPBACK);
+    } else if (family == AF_INET)
+        memcpy(&in, name, sizeof in);
+    else
+        return fail(WSAEAFNOSUPPORT);
+    return connect(fd, (struct sockaddr *)&in, sizeof in) ? fail_errno() : 0;
+}
+
+int ws_send(uint32_t s, const char *buf, int len, int flags)
+{
+    int fd = sock(s);
+    if (fd < 0)
+        return fail(WSAENOTSOCK);
+    ssize_t n = send(fd, buf, len, (flags & 3) | MSG_NOSIGNAL);
+    return n < 0 ? fail_io(fd) : (int)n;
+}
+
+int ws_recv(uint32_t s, char *buf, int len, int flags)
+{
+    int fd = sock(s);
+    if (fd < 0)
+        return fail(WSAENOTSOCK);
+    ssize_t n = recv(fd, buf, len, flags & 3);
+    return n < 0 ? fail_io(fd) : (int)n;
+}
+
+/* Windows fd_set (x64): a 4-byte count, then 64 eight-byte SOCKETs from offset 8. */
+typedef struct { uint32_t count; uint32_t pad; uint64_t fds[64]; } wfd_set;
+
+static int to_linux(wfd_set *w, fd_set *l, int *max)
+{
+    FD_ZERO(l);
+    for (uint32_t i = 0; w && i < w->count && i < 64; i++) {
+        int fd = sock((uint32_t)w->fds[i]);
+        if (fd < 0 || fd >= FD_SETSIZE)
+            return -1;
+        FD_SET(fd, l);
+        if (fd > *max)
+            *max = fd;
+    }
+    return 0;
+}
+
+static int pending_error(int fd)
+{
+    int err = 0;
+    socklen_t n = sizeof err;
+    return getsockopt(fd, SOL_SOCKET, SO_ERROR, &err, &n) == 0 ? err : 0;
+}
+
+/* As on Windows, a non-blocking connect that failed shows in the except set, not the write set.
+   Returns how many sockets are ready in all sets. */
+int ws_select(int nfds, wfd_set *r, wfd_set *w, wfd_set *e, const int32_t *timeout)
+{
+    fd_set lr, lw, le;
+    int max = -1, total = 0;
+    (void)nfds;
+    if (to_linux(r, &lr, &max) || to_linux(w, &lw, &max) || to_linux(e, &le, &max))
+        return fail(WSAENOTSOCK);
+    struct timeval tv, *ptv = NULL;
+    if (timeout) {
+        tv.tv_sec = timeout[0];
+        tv.tv_usec = timeout[1];
+        ptv = &tv;
+    }
+    fd_set le_in = le;
+    if (select(max + 1, &lr, &lw, &le, ptv) < 0)
+        return fail_errno();
+    /* connect failures: writable on Linux, excepted on Windows */
+    for (int fd = 0; fd <= max; fd++)
+        if (FD_ISSET(fd, &lw) && pending_error(fd)) {
+            FD_CLR(fd, &lw);
+            if (FD_ISSET(fd, &le_in))
+                FD_SET(fd, &le);
+        }
+    wfd_set *sets[3] = { r, w, e };
+    fd_set *ls[3] = { &lr, &lw, &le };
+    for (int k = 0; k < 3; k++) {
+        if (!sets[k])
+            continue;
+        uint32_t n = 0;
+        for (uint32_t i = 0; i < sets[k]->count && i < 64; i++)
+            if (FD_ISSET((int)sets[k]->fds[i], ls[k]))
+                sets[k]->fds[n++] = sets[k]->fds[i];
+        sets[k]->count = n;
+        total += n;
+    }
+    return total;
+}
+
+int ws_setsockopt(uint32_t s, int level, int name, const char *val, int len)
+{
+    int fd = sock(s), v = 0;
+    if (fd < 0)
+        return fail(WSAENOTSOCK);
+    if (level == WSOL_RFCOMM)
+        return 0;       /* authentication, encryption, MTU: nothing to set on a TCP link */
+    if (!val || len < 4)
+        return fail(WSAEFAULT);
+    memcpy(&v, val, 4);
+    if (level == WSOL_SOCKET) {
+        if (name == WSO_RCVTIMEO || name == WSO_SNDTIMEO) {
+            /* Windows gives milliseconds in a DWORD */
+            struct timeval tv = { (uint32_t)v / 1000, ((uint32_t)v % 1000) * 1000 };
+            return setsockopt(fd, SOL_SOCKET, name == WSO_RCVTIMEO ? SO_RCVTIMEO : SO_SNDTIMEO, &tv, sizeof tv)
+                       ? fail_errno() : 0;
+        }
+        int ln = name == WSO_KEEPALIVE ? SO_KEEPALIVE : name == WSO_SNDBUF ? SO_SNDBUF
+               : name == WSO_RCVBUF ? SO_RCVBUF : name == 4 ? SO_REUSEADDR : -1;
+        if (ln < 0)
+            return fail(WSAENOPROTOOPT);
+        return setsockopt(fd, SOL_SOCKET, ln, &v, sizeof v) ? fail_errno() : 0;
+    }
+    if (level == IPPROTO_TCP && name == TCP_NODELAY)
+        return setsockopt(fd, IPPROTO_TCP, TCP_NODELAY, &v, sizeof v) ? fail_errno() : 0;
+    return fail(WSAENOPROTOOPT);
+}
+
+int ioctlsocket(uint32_t s, int cmd, uint32_t *arg)
+{
+    int fd = sock(s);
+    if (fd < 0)
+        return fail(WSAENOTSOCK);
+    if (!arg)
+        return fail(WSAEFAULT);
+    if (cmd == WFIONBIO) {
+        int fl = fcntl(fd, F_GETFL);
+        return fcntl(fd, F_SETFL, *arg ? fl | O_NONBLOCK : fl & ~O_NONBLOCK) ? fail_errno() : 0;
+    }
+    if (cmd == WFIONREAD) {
+        int n = 0;
+        if (ioctl(fd, FIONREAD, &n))
+            return fail_errno();
+        *arg = (uint32_t)n;
+        return 0;
+    }
+    return fail(WSAEINVAL);
+}
