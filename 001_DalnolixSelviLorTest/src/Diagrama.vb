@@ -75,6 +75,11 @@ Namespace Global.Controles.Espectro.Espectro
             End Sub
         End Structure
 
+        ' Los bordes del selector; las marcas de cada diagrama siguen desde MARCA_PROPIA.
+        Protected Const MARCA_SEL1 As Integer = 0
+        Protected Const MARCA_SEL2 As Integer = 1
+        Protected Const MARCA_PROPIA As Integer = 2
+
         Protected Structure MarcaEje
             Public Valor As Double
             Public Texto As String
@@ -97,6 +102,10 @@ Namespace Global.Controles.Espectro.Espectro
         Private m_SelVisible As Boolean
         Private m_Sel1 As Single
         Private m_Sel2 As Single
+
+        Private m_TituloRefGeneral As String
+        Private m_TituloRefCursor As String
+        Private m_TituloRefSelector As String
 
         Private m_Zona As Zona = Zona.Fuera
         Private m_Arrastre As Integer = -1
@@ -230,6 +239,53 @@ Namespace Global.Controles.Espectro.Espectro
                 Return m_Zona
             End Get
         End Property
+
+        Public Property TituloRefGeneral() As String
+            Get
+                Return m_TituloRefGeneral
+            End Get
+            Set(ByVal Value As String)
+                m_TituloRefGeneral = Value
+                Redibujar()
+            End Set
+        End Property
+
+        Public Property TituloRefCursor() As String
+            Get
+                Return m_TituloRefCursor
+            End Get
+            Set(ByVal Value As String)
+                m_TituloRefCursor = Value
+                Redibujar()
+            End Set
+        End Property
+
+        Public Property TituloRefSelector() As String
+            Get
+                Return m_TituloRefSelector
+            End Get
+            Set(ByVal Value As String)
+                m_TituloRefSelector = Value
+                Redibujar()
+            End Set
+        End Property
+
+        ''' <summary>Amplitud: EjeYMax a la mitad o al doble.</summary>
+        Public Overridable Sub ZoomMas()
+            EjeYMax = EjeYMax / 2
+        End Sub
+
+        Public Overridable Sub ZoomMenos()
+            EjeYMax = EjeYMax * 2
+        End Sub
+
+        ''' <summary>
+        ''' Una posición fuera de la vista (o en su borde) se lleva a la fracción F de la vista.
+        ''' </summary>
+        Protected Function EnVista(ByVal X As Single, ByVal F As Single) As Single
+            If X > VistaXMin AndAlso X < VistaXMax Then Return X
+            Return VistaXMin + F * (VistaXMax - VistaXMin)
+        End Function
 #End Region
 
 #Region " Actualización "
@@ -256,12 +312,19 @@ Namespace Global.Controles.Espectro.Espectro
         Protected MustOverride Function YaPixel(ByVal V As Double) As Single
         Protected MustOverride Function PixelAY(ByVal P As Single) As Single
         Protected MustOverride Function MarcasY() As List(Of MarcaEje)
-        Protected MustOverride Function TextoX(ByVal X As Double, ByVal Paso As Double) As String
         Protected MustOverride Function LeyendaEjeX() As String
         Protected MustOverride Sub DibujarDatos(ByVal G As Graphics)
         Protected MustOverride Function GetTablas() As List(Of TablaRef)
+        ''' <summary>Las marcas propias que se arrastran (Id desde MARCA_PROPIA); el selector lo agrega la base.</summary>
         Protected MustOverride Function GetMarcas() As List(Of Marca)
         Protected MustOverride Sub MoverMarca(ByVal Id As Integer, ByVal X As Single, ByVal Y As Single)
+
+        ''' <summary>Unidades del texto del eje X por unidad de X (60 para CPM sobre Hz).</summary>
+        Protected Overridable ReadOnly Property FactorX() As Double
+            Get
+                Return 1
+            End Get
+        End Property
 
         Protected Overridable ReadOnly Property EjeSupVisible() As Boolean
             Get
@@ -288,13 +351,33 @@ Namespace Global.Controles.Espectro.Espectro
         ''' <summary>
         ''' Redondea hacia arriba a un valor legible: 1, 2, 2.5 o 5 por una potencia de diez.
         ''' </summary>
-        Protected Shared Function Redondear(ByVal V As Double) As Single
+        Protected Shared Function Redondear(ByVal V As Double) As Double
             If V <= 0 OrElse Double.IsNaN(V) OrElse Double.IsInfinity(V) Then Return 0
             Dim P As Double = Math.Pow(10, Math.Floor(Math.Log10(V)))
-            For Each K As Double In New Double() {1, 2, 2.5, 5, 10}
-                If V <= K * P * 1.000001 Then Return CSng(K * P)
+            For Each K As Double In New Double() {1, 2, 2.5, 5}
+                If V <= K * P * 1.000001 Then Return K * P
             Next
-            Return CSng(10 * P)
+            Return 10 * P
+        End Function
+
+        ''' <summary>
+        ''' Marcas del eje X en los múltiplos de Paso, que van en unidades de texto (la marca del
+        ''' valor V está en X = V / Factor); cada V se calcula como k·Paso, sin acumular.
+        ''' </summary>
+        Protected Function MarcasX(ByVal Paso As Double, ByVal Factor As Double, ByVal Sufijo As String) As List(Of MarcaEje)
+            Dim L As New List(Of MarcaEje)
+            If Not Paso > 0 OrElse VistaXMax < VistaXMin Then Return L
+            For k As Long = CLng(Math.Ceiling(VistaXMin * Factor / Paso - 0.000001)) To CLng(Math.Floor(VistaXMax * Factor / Paso + 0.000001))
+                L.Add(New MarcaEje(k * Paso / Factor, NumEje(k * Paso, Paso) & Sufijo))
+            Next
+            Return L
+        End Function
+
+        ''' <summary>
+        ''' Las marcas del eje X en un paso legible que deja a lo sumo DivisionesX divisiones.
+        ''' </summary>
+        Protected Function MarcasEjeX() As List(Of MarcaEje)
+            Return MarcasX(Redondear((VistaXMax - VistaXMin) * FactorX / Math.Max(1, m_Grafico.DivisionesX)), FactorX, "")
         End Function
 
         ''' <summary>
@@ -434,10 +517,9 @@ Namespace Global.Controles.Espectro.Espectro
         Private Sub DibujarCuadricula(ByVal G As Graphics)
             Using P As New Pen(Color.Gainsboro)
                 P.DashStyle = Drawing2D.DashStyle.Dot
-                Dim N As Integer = Math.Max(1, m_Grafico.DivisionesX)
-                For i As Integer = 1 To N - 1
-                    Dim X As Single = RGrafico.Left + i * RGrafico.Width / N
-                    G.DrawLine(P, X, RGrafico.Top, X, RGrafico.Bottom)
+                For Each ME1 As MarcaEje In MarcasEjeX()
+                    Dim X As Single = XaPixel(ME1.Valor)
+                    If X > RGrafico.Left + 0.5 AndAlso X < RGrafico.Right - 0.5 Then G.DrawLine(P, X, RGrafico.Top, X, RGrafico.Bottom)
                 Next
                 For Each ME1 As MarcaEje In MarcasY()
                     Dim Y As Single = YaPixel(ME1.Valor)
@@ -449,22 +531,31 @@ Namespace Global.Controles.Espectro.Espectro
         End Sub
 
         Private Sub DibujarEjeX(ByVal G As Graphics)
-            Dim N As Integer = Math.Max(1, m_Grafico.DivisionesX)
-            Dim Paso As Double = (VistaXMax - VistaXMin) / N
             Dim H As Single = FuenteEje.GetHeight(G)
-            ' Si los textos no caben en cada división se escribe uno de cada dos, o de cada tres...
-            Dim Ancho As Single = Math.Max(G.MeasureString(TextoX(VistaXMin, Paso), FuenteEje).Width, _
-                                           G.MeasureString(TextoX(VistaXMax, Paso), FuenteEje).Width) + 4
-            Dim Salto As Integer = Math.Max(1, CInt(Math.Ceiling(Ancho / Math.Max(1, RGrafico.Width / N))))
             Dim Sf As New StringFormat With {.Alignment = StringAlignment.Center}
-            For i As Integer = 0 To N
-                Dim X As Single = RGrafico.Left + i * RGrafico.Width / N
-                G.DrawLine(Pens.Black, X, RGrafico.Bottom, X, RGrafico.Bottom + 3)
-                If i Mod Salto = 0 Then
-                    G.DrawString(TextoX(VistaXMin + i * Paso, Paso), FuenteEje, Brushes.Black, X, RGrafico.Bottom + 3, Sf)
+            DibujarMarcasX(G, MarcasEjeX(), True)
+            G.DrawString(LeyendaEjeX(), FuenteEje, Brushes.Black, RGrafico.Left + RGrafico.Width / 2, RGrafico.Bottom + 3 + H, Sf)
+        End Sub
+
+        ''' <summary>
+        ''' Marcas de un eje horizontal, bajo el gráfico o sobre él; el texto que pisaría al
+        ''' anterior no se escribe.
+        ''' </summary>
+        Protected Sub DibujarMarcasX(ByVal G As Graphics, ByVal Marcas As List(Of MarcaEje), ByVal Abajo As Boolean)
+            Dim Y As Single = If(Abajo, RGrafico.Bottom, RGrafico.Top)
+            Dim D As Single = If(Abajo, 3, -3)
+            Dim Sf As New StringFormat With {.Alignment = StringAlignment.Center, _
+                                             .LineAlignment = If(Abajo, StringAlignment.Near, StringAlignment.Far)}
+            Dim Ultimo As Single = Single.MinValue
+            For Each ME1 As MarcaEje In Marcas
+                Dim X As Single = XaPixel(ME1.Valor)
+                G.DrawLine(Pens.Black, X, Y, X, Y + D)
+                Dim W As Single = G.MeasureString(ME1.Texto, FuenteEje).Width + 4
+                If X - W / 2 > Ultimo Then
+                    G.DrawString(ME1.Texto, FuenteEje, Brushes.Black, X, Y + D, Sf)
+                    Ultimo = X + W / 2
                 End If
             Next
-            G.DrawString(LeyendaEjeX(), FuenteEje, Brushes.Black, RGrafico.Left + RGrafico.Width / 2, RGrafico.Bottom + 3 + H, Sf)
         End Sub
 
         Private Sub DibujarEjeY(ByVal G As Graphics)
@@ -529,6 +620,27 @@ Namespace Global.Controles.Espectro.Espectro
             If X < VistaXMin OrElse X > VistaXMax Then Return
             Dim Px As Single = XaPixel(X)
             G.DrawLine(P, Px, RGrafico.Top, Px, RGrafico.Bottom)
+        End Sub
+
+        ''' <summary>
+        ''' Líneas de trazos en Origen + k·Paso, para k de k0 a k1, hasta el final de la vista.
+        ''' </summary>
+        Protected Sub Peine(ByVal G As Graphics, ByVal C As Color, ByVal Origen As Double, ByVal Paso As Double, ByVal k0 As Integer, ByVal k1 As Integer)
+            If Not Paso > 0 Then Return
+            Using P As New Pen(C)
+                P.DashStyle = Drawing2D.DashStyle.Dash
+                For k As Integer = k0 To k1
+                    If Origen + k * Paso > VistaXMax Then Exit For
+                    LineaVertical(G, P, Origen + k * Paso)
+                Next
+            End Using
+        End Sub
+
+        Protected Sub LineaCursor(ByVal G As Graphics, ByVal Visible As Boolean, ByVal C As Color, ByVal X As Double)
+            If Not Visible Then Return
+            Using P As New Pen(C)
+                LineaVertical(G, P, X)
+            End Using
         End Sub
 
         Protected Sub DibujarSelector(ByVal G As Graphics)
@@ -596,10 +708,8 @@ Namespace Global.Controles.Espectro.Espectro
         Protected Overrides Sub OnMouseMove(ByVal e As MouseEventArgs)
             DisponerPantalla()
             If m_Arrastre >= 0 Then
-                MoverMarca(m_Arrastre, _
-                           Math.Max(RGrafico.Left, Math.Min(RGrafico.Right, e.X)), _
-                           Math.Max(RGrafico.Top, Math.Min(RGrafico.Bottom, e.Y)))
-                Invalidate()
+                Mover(Math.Max(RGrafico.Left, Math.Min(RGrafico.Right, e.X)), _
+                      Math.Max(RGrafico.Top, Math.Min(RGrafico.Bottom, e.Y)))
             Else
                 m_Zona = ZonaEn(e.X, e.Y)
             End If
@@ -612,17 +722,19 @@ Namespace Global.Controles.Espectro.Espectro
             If e.Button = MouseButtons.Left AndAlso m_Zona = Zona.Grafico Then
                 ' Se arrastra el cursor o borde de selector visible más cercano al mouse.
                 Dim Dist As Single = Single.MaxValue
-                For Each M As Marca In GetMarcas()
+                Dim Marcas As List(Of Marca) = GetMarcas()
+                If m_SelVisible Then
+                    Marcas.Add(New Marca(MARCA_SEL1, False, XaPixel(m_Sel1)))
+                    Marcas.Add(New Marca(MARCA_SEL2, False, XaPixel(m_Sel2)))
+                End If
+                For Each M As Marca In Marcas
                     Dim D As Single = Math.Abs(If(M.Horizontal, e.Y, e.X) - M.Pixel)
                     If D < Dist Then
                         Dist = D
                         m_Arrastre = M.Id
                     End If
                 Next
-                If m_Arrastre >= 0 Then
-                    MoverMarca(m_Arrastre, e.X, e.Y)
-                    Invalidate()
-                End If
+                If m_Arrastre >= 0 Then Mover(e.X, e.Y)
             End If
             MyBase.OnMouseDown(e)
         End Sub
@@ -633,18 +745,22 @@ Namespace Global.Controles.Espectro.Espectro
         End Sub
 
         ''' <summary>
-        ''' Mueve un borde del selector; si cruza al otro se intercambian. Avisa con OnSelectorMoved.
+        ''' Lleva al pixel (X, Y) la marca que se arrastra. Un borde del selector que cruza al otro
+        ''' se intercambia con él; el selector avisa con OnSelectorMoved.
         ''' </summary>
-        Protected Function MoverSelector(ByVal Id As Integer, ByVal X As Single, ByVal IdBorde1 As Integer) As Integer
-            If Id = IdBorde1 Then m_Sel1 = X Else m_Sel2 = X
-            If m_Sel1 > m_Sel2 Then
-                Dim T As Single = m_Sel1 : m_Sel1 = m_Sel2 : m_Sel2 = T
-                Id = If(Id = IdBorde1, IdBorde1 + 1, IdBorde1)
-                m_Arrastre = Id
+        Private Sub Mover(ByVal X As Single, ByVal Y As Single)
+            If m_Arrastre > MARCA_SEL2 Then
+                MoverMarca(m_Arrastre, X, Y)
+            Else
+                If m_Arrastre = MARCA_SEL1 Then m_Sel1 = PixelAX(X) Else m_Sel2 = PixelAX(X)
+                If m_Sel1 > m_Sel2 Then
+                    Dim T As Single = m_Sel1 : m_Sel1 = m_Sel2 : m_Sel2 = T
+                    m_Arrastre = MARCA_SEL1 + MARCA_SEL2 - m_Arrastre
+                End If
+                RaiseEvent OnSelectorMoved(m_Sel1, m_Sel2)
             End If
-            RaiseEvent OnSelectorMoved(m_Sel1, m_Sel2)
-            Return Id
-        End Function
+            Invalidate()
+        End Sub
 #End Region
 
 #Region " Copia e impresión "

@@ -31,13 +31,11 @@ Namespace Global.Controles.Espectro.Espectro
         End Enum
 
         Private Enum Id
-            Sel1 = 0
-            Sel2 = 1
-            Cursor = 2
-            Arm = 3
-            BandasFrec = 4
-            BandasDelta = 5
-            PicosNivel = 6
+            Cursor = MARCA_PROPIA
+            Arm
+            BandasFrec
+            BandasDelta
+            PicosNivel
         End Enum
 #End Region
 
@@ -136,13 +134,10 @@ Namespace Global.Controles.Espectro.Espectro
         Private m_EtiquetasVisibles As Boolean
         Private m_EtiquetasEnable As Boolean
 
-        Private m_TituloRefGeneral As String
-        Private m_TituloRefCursor As String
         Private m_TituloRefCursorArm As String
         Private m_TituloRefCursorBandas As String
         Private m_TituloRefCursorPicos As String
         Private m_TituloRefEtiquetas As String
-        Private m_TituloRefSelector As String
 
         ' Armónicas y picos que se marcan y listan, y bandas laterales a cada lado.
         Private Const MAX_FILAS As Integer = 10
@@ -369,17 +364,18 @@ Namespace Global.Controles.Espectro.Espectro
             Return HayLineas() OrElse HayReferencia()
         End Function
 
-        Public Sub ZoomMas()
+        ''' <summary>En escala logarítmica el zoom cambia el tope en una década.</summary>
+        Public Overrides Sub ZoomMas()
             If m_EscalaAmp = EscAmp.Lineal Then
-                EjeYMax = EjeYMax / 2
+                MyBase.ZoomMas()
             ElseIf m_EjeYLogMax / 10 > m_EjeYLogMin Then
                 EjeYLogMax = m_EjeYLogMax / 10
             End If
         End Sub
 
-        Public Sub ZoomMenos()
+        Public Overrides Sub ZoomMenos()
             If m_EscalaAmp = EscAmp.Lineal Then
-                EjeYMax = EjeYMax * 2
+                MyBase.ZoomMenos()
             Else
                 EjeYLogMax = m_EjeYLogMax * 10
             End If
@@ -394,16 +390,10 @@ Namespace Global.Controles.Espectro.Espectro
             Return If(UnidadY, "")
         End Function
 
+        ''' <summary>Dónde estuvo el mouse por última vez (EMousePlace tiene los valores de Zona).</summary>
         Public ReadOnly Property MousePosicion() As EMousePlace
             Get
-                Select Case ZonaMouse
-                    Case Zona.Grafico : Return EMousePlace.Grafico
-                    Case Zona.EjeX : Return EMousePlace.EjeFrec
-                    Case Zona.EjeY : Return EMousePlace.EjeY
-                    Case Zona.EjeSup : Return EMousePlace.EjeOrden
-                    Case Zona.Referencia : Return EMousePlace.Referencia
-                    Case Else : Return EMousePlace.Ninguno
-                End Select
+                Return CType(ZonaMouse, EMousePlace)
             End Get
         End Property
 #End Region
@@ -549,34 +539,22 @@ Namespace Global.Controles.Espectro.Espectro
         End Sub
 
         ''' <summary>
-        ''' Lleva el cursor al máximo más cercano: desde su línea sube por la ladera hasta el pico. En
-        ''' una meseta sube por el lado donde la línea mayor está más cerca.
+        ''' Lleva el cursor al máximo cercano: a la línea mayor a menos de media división de la
+        ''' vista, y desde ella otra vez, hasta que la mayor sea la misma; así los pequeños máximos
+        ''' del ruido no lo detienen. Entre líneas iguales queda la más cercana.
         ''' </summary>
         Public Sub AjustarCursor()
             If Not AjustarCursorEnable Then Return
             Dim L As Single() = m_Lineas
-            Dim N As Integer = L.Length
-            Dim i As Integer = Math.Max(0, Math.Min(N - 1, Indice(m_CursorFrec)))
+            Dim k As Integer = Math.Max(1, CInt((m_FrecSup - m_FrecInf) / Math.Max(1, Grafico.DivisionesX) / 2 / DeltaF()))
+            Dim i As Integer = Math.Max(0, Math.Min(L.Length - 1, Indice(m_CursorFrec)))
             Do
-                Dim Izq As Integer = i, Der As Integer = i
-                Do While Izq > 0 AndAlso L(Izq - 1) = L(i)
-                    Izq -= 1
-                Loop
-                Do While Der < N - 1 AndAlso L(Der + 1) = L(i)
-                    Der += 1
-                Loop
-                Dim SubeIzq As Boolean = Izq > 0 AndAlso L(Izq - 1) > L(i)
-                Dim SubeDer As Boolean = Der < N - 1 AndAlso L(Der + 1) > L(i)
-                If SubeIzq AndAlso SubeDer Then
-                    Dim DIzq As Integer = i - Izq, DDer As Integer = Der - i
-                    If DIzq < DDer OrElse (DIzq = DDer AndAlso L(Izq - 1) >= L(Der + 1)) Then i = Izq - 1 Else i = Der + 1
-                ElseIf SubeIzq Then
-                    i = Izq - 1
-                ElseIf SubeDer Then
-                    i = Der + 1
-                Else
-                    Exit Do
-                End If
+                Dim j As Integer = i
+                For m As Integer = Math.Max(0, i - k) To Math.Min(L.Length - 1, i + k)
+                    If L(m) > L(j) OrElse (L(m) = L(j) AndAlso Math.Abs(m - i) < Math.Abs(j - i)) Then j = m
+                Next
+                If j = i Then Exit Do
+                i = j
             Loop
             CursorFrec = CSng(i * DeltaF())
         End Sub
@@ -614,26 +592,6 @@ Namespace Global.Controles.Espectro.Espectro
             Redibujar()
         End Sub
 
-        Public Property TituloRefGeneral() As String
-            Get
-                Return m_TituloRefGeneral
-            End Get
-            Set(ByVal Value As String)
-                m_TituloRefGeneral = Value
-                Redibujar()
-            End Set
-        End Property
-
-        Public Property TituloRefCursor() As String
-            Get
-                Return m_TituloRefCursor
-            End Get
-            Set(ByVal Value As String)
-                m_TituloRefCursor = Value
-                Redibujar()
-            End Set
-        End Property
-
         Public Property TituloRefCursorArm() As String
             Get
                 Return m_TituloRefCursorArm
@@ -670,16 +628,6 @@ Namespace Global.Controles.Espectro.Espectro
             End Get
             Set(ByVal Value As String)
                 m_TituloRefEtiquetas = Value
-                Redibujar()
-            End Set
-        End Property
-
-        Public Property TituloRefSelector() As String
-            Get
-                Return m_TituloRefSelector
-            End Get
-            Set(ByVal Value As String)
-                m_TituloRefSelector = Value
                 Redibujar()
             End Set
         End Property
@@ -777,11 +725,6 @@ Namespace Global.Controles.Espectro.Espectro
             If m_EscalaAmp = EscAmp.Lineal Then Return EjeYMax
             Return m_EjeYLogMax
         End Function
-
-        Private Function EnVista(ByVal F As Single, ByVal Fraccion As Single) As Single
-            If F > m_FrecInf AndAlso F < m_FrecSup Then Return F
-            Return m_FrecInf + Fraccion * (m_FrecSup - m_FrecInf)
-        End Function
 #End Region
 
 #Region " Dibujo y tablas "
@@ -836,9 +779,11 @@ Namespace Global.Controles.Espectro.Espectro
             Return L
         End Function
 
-        Protected Overrides Function TextoX(ByVal X As Double, ByVal Paso As Double) As String
-            Return NumEje(X * FactorF(), Paso * FactorF())
-        End Function
+        Protected Overrides ReadOnly Property FactorX() As Double
+            Get
+                Return FactorF()
+            End Get
+        End Property
 
         Protected Overrides Function LeyendaEjeX() As String
             Return "Frecuencia [" & GetUnidadFrec() & "]"
@@ -852,26 +797,18 @@ Namespace Global.Controles.Espectro.Espectro
 
         ''' <summary>
         ''' Eje de órdenes (frecuencia ÷ Rpm/60) sobre el gráfico: en cada orden entero si caben,
-        ''' si no en cada división.
+        ''' si no en los múltiplos de un paso legible.
         ''' </summary>
-        Protected Overrides Sub DibujarEjeSup(ByVal G As Graphics)
-            Dim F1 As Double = m_Rpm / 60
-            Dim O0 As Double = m_FrecInf / F1, O1 As Double = m_FrecSup / F1
-            Dim Sf As New StringFormat With {.Alignment = StringAlignment.Center, .LineAlignment = StringAlignment.Far}
-            Dim Ultimo As Single = Single.MinValue
+        Protected Function MarcasOrden() As List(Of MarcaEje)
+            Dim OrdenesPorHz As Double = 60 / m_Rpm
             Dim Paso As Double = 1
-            If O1 - O0 > 2 * Grafico.DivisionesX Then Paso = (O1 - O0) / Grafico.DivisionesX
-            Dim k0 As Double = If(Paso = 1, Math.Ceiling(O0), O0)
-            For O As Double = k0 To O1 + Paso * 0.001 Step Paso
-                Dim X As Single = XaPixel(O * F1)
-                G.DrawLine(Pens.Black, X, RGrafico.Top - 3, X, RGrafico.Top)
-                Dim Txt As String = NumEje(O, Paso) & "X"
-                Dim W As Single = G.MeasureString(Txt, FuenteEje).Width
-                If X - W / 2 > Ultimo Then
-                    G.DrawString(Txt, FuenteEje, Brushes.Black, X, RGrafico.Top - 2, Sf)
-                    Ultimo = X + W / 2
-                End If
-            Next
+            Dim Ancho As Double = (m_FrecSup - m_FrecInf) * OrdenesPorHz
+            If Ancho > 2 * Grafico.DivisionesX Then Paso = Redondear(Ancho / Grafico.DivisionesX)
+            Return MarcasX(Paso, OrdenesPorHz, "X")
+        End Function
+
+        Protected Overrides Sub DibujarEjeSup(ByVal G As Graphics)
+            DibujarMarcasX(G, MarcasOrden(), False)
         End Sub
 
         Protected Overrides Sub DibujarDatos(ByVal G As Graphics)
@@ -904,43 +841,14 @@ Namespace Global.Controles.Espectro.Espectro
                 End Using
             End If
 
-            If m_CursorArmVisible AndAlso m_CursorArmFrec > 0 Then
-                Using P As New Pen(Color.Magenta)
-                    P.DashStyle = Drawing2D.DashStyle.Dash
-                    Dim k As Integer = 1
-                    Do While k * m_CursorArmFrec <= m_FrecSup AndAlso k <= MAX_FILAS
-                        LineaVertical(G, P, k * m_CursorArmFrec)
-                        k += 1
-                    Loop
-                End Using
-            End If
-
-            If m_CursorBandasVisible Then
-                Using P As New Pen(Color.DarkGreen)
-                    LineaVertical(G, P, m_CursorBandasFrec)
-                    P.DashStyle = Drawing2D.DashStyle.Dash
-                    If m_CursorBandasDelta > 0 Then
-                        For k As Integer = 1 To MAX_BANDAS
-                            LineaVertical(G, P, m_CursorBandasFrec - k * m_CursorBandasDelta)
-                            LineaVertical(G, P, m_CursorBandasFrec + k * m_CursorBandasDelta)
-                        Next
-                    End If
-                End Using
-            End If
-
-            If m_CursorVisible Then
-                Using P As New Pen(Color.Red)
-                    LineaVertical(G, P, m_CursorFrec)
-                End Using
-            End If
+            If m_CursorArmVisible Then Peine(G, Color.Magenta, 0, m_CursorArmFrec, 1, MAX_FILAS)
+            If m_CursorBandasVisible Then Peine(G, Color.DarkGreen, m_CursorBandasFrec, m_CursorBandasDelta, -MAX_BANDAS, MAX_BANDAS)
+            LineaCursor(G, m_CursorBandasVisible, Color.DarkGreen, m_CursorBandasFrec)
+            LineaCursor(G, m_CursorVisible, Color.Red, m_CursorFrec)
         End Sub
 
         Protected Overrides Function GetMarcas() As List(Of Marca)
             Dim L As New List(Of Marca)
-            If SelectorVisible Then
-                L.Add(New Marca(Id.Sel1, False, XaPixel(Sel1)))
-                L.Add(New Marca(Id.Sel2, False, XaPixel(Sel2)))
-            End If
             If m_CursorVisible Then L.Add(New Marca(Id.Cursor, False, XaPixel(m_CursorFrec)))
             If m_CursorArmVisible Then L.Add(New Marca(Id.Arm, False, XaPixel(m_CursorArmFrec)))
             If m_CursorBandasVisible Then
@@ -954,7 +862,6 @@ Namespace Global.Controles.Espectro.Espectro
         Protected Overrides Sub MoverMarca(ByVal IdMarca As Integer, ByVal X As Single, ByVal Y As Single)
             Dim F As Single = PixelAX(X)
             Select Case CType(IdMarca, Id)
-                Case Id.Sel1, Id.Sel2 : MoverSelector(IdMarca, F, Id.Sel1)
                 Case Id.Cursor : m_CursorFrec = F
                 Case Id.Arm : If F > 0 Then m_CursorArmFrec = F
                 Case Id.BandasFrec : m_CursorBandasFrec = F
@@ -967,7 +874,7 @@ Namespace Global.Controles.Espectro.Espectro
             Dim L As New List(Of TablaRef)
             Dim Hay As Boolean = HayLineas()
 
-            Dim T As New TablaRef(If(m_TituloRefGeneral, "General"))
+            Dim T As New TablaRef(If(TituloRefGeneral, "General"))
             If Nombre IsNot Nothing AndAlso Nombre.Length > 0 Then T.Agregar("Nombre", Nombre)
             T.Agregar("Fmax", TextoF(m_Fmax))
             T.Agregar("Líneas", If(m_Lineas Is Nothing, "0", m_Lineas.Length.ToString))
@@ -977,7 +884,7 @@ Namespace Global.Controles.Espectro.Espectro
             L.Add(T)
 
             If m_CursorVisible Then
-                T = New TablaRef(If(m_TituloRefCursor, "Cursor"))
+                T = New TablaRef(If(TituloRefCursor, "Cursor"))
                 T.Agregar("Frecuencia", TextoF(m_CursorFrec))
                 If m_Rpm > 0 Then T.Agregar("Orden", ConUnidad(Num(m_CursorFrec / (m_Rpm / 60)), "X"))
                 T.Agregar("Amplitud", TextoA(If(Hay, AmplitudEn(m_CursorFrec), Double.NaN)))
@@ -1025,7 +932,7 @@ Namespace Global.Controles.Espectro.Espectro
             End If
 
             If SelectorVisible Then
-                T = New TablaRef(If(m_TituloRefSelector, "Selector"))
+                T = New TablaRef(If(TituloRefSelector, "Selector"))
                 T.Agregar("Desde", TextoF(Sel1))
                 T.Agregar("Hasta", TextoF(Sel2))
                 T.Agregar("RMS banda", TextoA(RmsBanda(Sel1, Sel2)))

@@ -24,12 +24,10 @@ Namespace Global.Controles.Espectro.Espectro
         End Enum
 
         Private Enum Id
-            Sel1 = 0
-            Sel2 = 1
-            Ppal = 2
-            Secd = 3
-            PerdX = 4
-            PerdDelta = 5
+            Ppal = MARCA_PROPIA
+            Secd
+            PerdX
+            PerdDelta
         End Enum
 #End Region
 
@@ -55,10 +53,7 @@ Namespace Global.Controles.Espectro.Espectro
         Private m_CursorPerdX As Single
         Private m_CursorPerdDelta As Single = 0.02F
 
-        Private m_TituloRefGeneral As String
-        Private m_TituloRefCursor As String
         Private m_TituloRefCursorPeriodico As String
-        Private m_TituloRefSelector As String
 
         Private WithEvents m_Sonido As New Global.Dalnolix.SelviLor.Test.ClsSonido
         Private m_GenerandoSonido As Boolean
@@ -225,28 +220,15 @@ Namespace Global.Controles.Espectro.Espectro
             Return m_Muestras IsNot Nothing AndAlso m_Muestras.Length > 0
         End Function
 
-        Public Sub ZoomMas()
-            EjeYMax = EjeYMax / 2
-        End Sub
-
-        Public Sub ZoomMenos()
-            EjeYMax = EjeYMax * 2
-        End Sub
-
         ''' <summary>Tiempo entre muestras.</summary>
         Public Function GetDeltaX() As Single
             Return 1 / m_Fs
         End Function
 
+        ''' <summary>Dónde estuvo el mouse por última vez (EMousePlace tiene los valores de Zona).</summary>
         Public ReadOnly Property MousePosicion() As EMousePlace
             Get
-                Select Case ZonaMouse
-                    Case Zona.Grafico : Return EMousePlace.Grafico
-                    Case Zona.EjeX : Return EMousePlace.EjeX
-                    Case Zona.EjeY : Return EMousePlace.EjeY
-                    Case Zona.Referencia : Return EMousePlace.Referencia
-                    Case Else : Return EMousePlace.Ninguno
-                End Select
+                Return CType(ZonaMouse, EMousePlace)
             End Get
         End Property
 #End Region
@@ -349,26 +331,6 @@ Namespace Global.Controles.Espectro.Espectro
             End Set
         End Property
 
-        Public Property TituloRefGeneral() As String
-            Get
-                Return m_TituloRefGeneral
-            End Get
-            Set(ByVal Value As String)
-                m_TituloRefGeneral = Value
-                Redibujar()
-            End Set
-        End Property
-
-        Public Property TituloRefCursor() As String
-            Get
-                Return m_TituloRefCursor
-            End Get
-            Set(ByVal Value As String)
-                m_TituloRefCursor = Value
-                Redibujar()
-            End Set
-        End Property
-
         Public Property TituloRefCursorPeriodico() As String
             Get
                 Return m_TituloRefCursorPeriodico
@@ -378,24 +340,6 @@ Namespace Global.Controles.Espectro.Espectro
                 Redibujar()
             End Set
         End Property
-
-        Public Property TituloRefSelector() As String
-            Get
-                Return m_TituloRefSelector
-            End Get
-            Set(ByVal Value As String)
-                m_TituloRefSelector = Value
-                Redibujar()
-            End Set
-        End Property
-
-        ''' <summary>
-        ''' Una posición fuera de la vista (o en su borde) se lleva a la fracción F de la vista.
-        ''' </summary>
-        Private Function EnVista(ByVal X As Single, ByVal F As Single) As Single
-            If X > m_EjeXMin AndAlso X < m_EjeXMax Then Return X
-            Return m_EjeXMin + F * (m_EjeXMax - m_EjeXMin)
-        End Function
 #End Region
 
 #Region " Sonido "
@@ -520,10 +464,6 @@ Namespace Global.Controles.Espectro.Espectro
             Return L
         End Function
 
-        Protected Overrides Function TextoX(ByVal X As Double, ByVal Paso As Double) As String
-            Return NumEje(X, Paso)
-        End Function
-
         Protected Overrides Function LeyendaEjeX() As String
             If m_UnidadX Is Nothing OrElse m_UnidadX.Length = 0 Then Return If(m_LeyendaX, "")
             Return If(m_LeyendaX, "") & " [" & m_UnidadX & "]"
@@ -546,34 +486,13 @@ Namespace Global.Controles.Espectro.Espectro
                 Next
             End If
 
-            If m_CursorPerdVisible AndAlso m_CursorPerdDelta > 0 Then
-                Using P As New Pen(Color.DarkGreen)
-                    P.DashStyle = Drawing2D.DashStyle.Dash
-                    Dim k As Integer = 0
-                    Do While m_CursorPerdX + k * m_CursorPerdDelta <= m_EjeXMax AndAlso k < 10000
-                        LineaVertical(G, P, m_CursorPerdX + k * m_CursorPerdDelta)
-                        k += 1
-                    Loop
-                End Using
-            End If
-            If m_CursorSecdVisible Then
-                Using P As New Pen(Color.Blue)
-                    LineaVertical(G, P, m_CursorSecdX)
-                End Using
-            End If
-            If m_CursorPpalVisible Then
-                Using P As New Pen(Color.Red)
-                    LineaVertical(G, P, m_CursorPpalX)
-                End Using
-            End If
+            If m_CursorPerdVisible Then Peine(G, Color.DarkGreen, m_CursorPerdX, m_CursorPerdDelta, 0, 10000)
+            LineaCursor(G, m_CursorSecdVisible, Color.Blue, m_CursorSecdX)
+            LineaCursor(G, m_CursorPpalVisible, Color.Red, m_CursorPpalX)
         End Sub
 
         Protected Overrides Function GetMarcas() As List(Of Marca)
             Dim L As New List(Of Marca)
-            If SelectorVisible Then
-                L.Add(New Marca(Id.Sel1, False, XaPixel(Sel1)))
-                L.Add(New Marca(Id.Sel2, False, XaPixel(Sel2)))
-            End If
             If m_CursorPpalVisible Then L.Add(New Marca(Id.Ppal, False, XaPixel(m_CursorPpalX)))
             If m_CursorSecdVisible Then L.Add(New Marca(Id.Secd, False, XaPixel(m_CursorSecdX)))
             If m_CursorPerdVisible Then
@@ -586,7 +505,6 @@ Namespace Global.Controles.Espectro.Espectro
         Protected Overrides Sub MoverMarca(ByVal IdMarca As Integer, ByVal X As Single, ByVal Y As Single)
             Dim V As Single = PixelAX(X)
             Select Case CType(IdMarca, Id)
-                Case Id.Sel1, Id.Sel2 : MoverSelector(IdMarca, V, Id.Sel1)
                 Case Id.Ppal : m_CursorPpalX = V
                 Case Id.Secd : m_CursorSecdX = V
                 Case Id.PerdX : m_CursorPerdX = V
@@ -600,7 +518,7 @@ Namespace Global.Controles.Espectro.Espectro
             Dim L As New List(Of TablaRef)
             Dim UX As String = m_UnidadX
 
-            Dim T As New TablaRef(If(m_TituloRefGeneral, "General"))
+            Dim T As New TablaRef(If(TituloRefGeneral, "General"))
             If Nombre IsNot Nothing AndAlso Nombre.Length > 0 Then T.Agregar("Nombre", Nombre)
             T.Agregar("Fs", ConUnidad(Num(m_Fs), "Hz"))
             T.Agregar("Muestras", If(m_Muestras Is Nothing, "0", m_Muestras.Length.ToString))
@@ -609,7 +527,7 @@ Namespace Global.Controles.Espectro.Espectro
             L.Add(T)
 
             If m_CursorPpalVisible OrElse m_CursorSecdVisible Then
-                T = New TablaRef(If(m_TituloRefCursor, "Cursores"))
+                T = New TablaRef(If(TituloRefCursor, "Cursores"))
                 If m_CursorPpalVisible Then
                     T.Agregar("Cursor 1", ConUnidad(Num(m_CursorPpalX), UX), ConUnidad(Num(ValorEn(m_CursorPpalX)), UnidadY))
                 End If
@@ -633,7 +551,7 @@ Namespace Global.Controles.Espectro.Espectro
             End If
 
             If SelectorVisible Then
-                T = New TablaRef(If(m_TituloRefSelector, "Selector"))
+                T = New TablaRef(If(TituloRefSelector, "Selector"))
                 T.Agregar("Desde", ConUnidad(Num(Sel1), UX))
                 T.Agregar("Hasta", ConUnidad(Num(Sel2), UX))
                 T.Agregar("Ancho", ConUnidad(Num(Sel2 - Sel1), UX))

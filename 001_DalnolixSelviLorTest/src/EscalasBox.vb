@@ -22,6 +22,11 @@ Friend Class EscalasBox
         Text = ""
         ' Only the first character of the culture's currency decimal separator is accepted.
         _DecimalSeparator = Application.CurrentCulture.NumberFormat.CurrencyDecimalSeparator.Chars(0)
+        ' Mono acomoda por Dock el cuadro de texto antes que los botones y los botones lo tapan (el
+        ' texto alineado a la derecha no se ve); al frente se acomoda después de ellos.
+        For Each C As Control In Controls
+            If TypeOf C Is TextBox Then C.BringToFront() : Exit For
+        Next
     End Sub
 
     Public Property Minimum() As Decimal

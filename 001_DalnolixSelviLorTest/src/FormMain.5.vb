@@ -550,8 +550,8 @@ Partial Public Class FormMain
             Me.DFdo.Refresh()
         ElseIf Me.TBB_Fdo_Autoescalar Is Btn Then
             Me.DFdo.BeginUpdate()
-            Me.DFdo.AjustarEjeY()
             Me.DFdo.AjustarEjeX()
+            Me.DFdo.AjustarEjeY()
             Me.DFdo.EndUpdate()
             Me.DFdo.Refresh()
         ElseIf Me.TBB_Fdo_ZoomMenos Is Btn Then

@@ -170,8 +170,8 @@ Partial Public Class FormMain
     Private Sub MI_Fdo_VerTodo_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MI_Fdo_VerTodo.Click
         DFdo.BeginUpdate()
         ' Both axes are refit inside one update, and Refresh then draws the result once.
-        DFdo.AjustarEjeY()
         DFdo.AjustarEjeX()
+        DFdo.AjustarEjeY()
         DFdo.EndUpdate()
         DFdo.Refresh()
     End Sub
@@ -307,8 +307,8 @@ Partial Public Class FormMain
 
         ElseIf e.Button Is TBB_Esp_AutoEscalar Then
             DEsp.BeginUpdate()
-            DEsp.AjustarEjeY()
             DEsp.AjustarEjeF()
+            DEsp.AjustarEjeY()
             DEsp.EndUpdate()
             DEsp.Refresh()
 
@@ -763,8 +763,8 @@ Partial Public Class FormMain
 
     Private Sub MI_Esp_VerTodo_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MI_Esp_VerTodo.Click
         DEsp.BeginUpdate()
-        DEsp.AjustarEjeY()
         DEsp.AjustarEjeF()
+        DEsp.AjustarEjeY()
         DEsp.EndUpdate()
         DEsp.Refresh()
     End Sub

@@ -1,4 +1,5 @@
 Imports System.Text
+Imports System.Runtime.InteropServices
 Imports System.Drawing
 
 ''' <summary>
@@ -19,29 +20,30 @@ Public Class IniData
 
     ''' <summary>
     ''' These are the ANSI ("A") entry points. Callers pass a space-filled string whose length
-    ''' tells the API how much room the result has.
+    ''' tells the API how much room the result has. The strings the API only reads are LPStr, so
+    ''' that no copy is written back into them (Mono writes one back, cut to the string's length).
     ''' </summary>
     Private Declare Function GetPrivateProfileString Lib "kernel32" Alias _
-        "GetPrivateProfileStringA" (ByVal lpAppName As String, _
-                     ByVal lpKeyName As String, _
-                     ByVal lpDefault As String, _
+        "GetPrivateProfileStringA" (<MarshalAs(UnmanagedType.LPStr)> ByVal lpAppName As String, _
+                     <MarshalAs(UnmanagedType.LPStr)> ByVal lpKeyName As String, _
+                     <MarshalAs(UnmanagedType.LPStr)> ByVal lpDefault As String, _
                      ByVal lpReturnedString As String, _
                      ByVal nSize As Int32, _
-                     ByVal lpFileName As String) As Int32
+                     <MarshalAs(UnmanagedType.LPStr)> ByVal lpFileName As String) As Int32
 
     Private Declare Function WritePrivateProfileString Lib "kernel32" _
                                       Alias "WritePrivateProfileStringA" _
-                                      (ByVal lpAppName As String, _
-                                       ByVal lpKeyName As String, _
-                                       ByVal lpString As String, _
-                                       ByVal lpFileName As String) As Int32
+                                      (<MarshalAs(UnmanagedType.LPStr)> ByVal lpAppName As String, _
+                                       <MarshalAs(UnmanagedType.LPStr)> ByVal lpKeyName As String, _
+                                       <MarshalAs(UnmanagedType.LPStr)> ByVal lpString As String, _
+                                       <MarshalAs(UnmanagedType.LPStr)> ByVal lpFileName As String) As Int32
 
 
     Private Declare Function GetPrivateProfileInt Lib "kernel32" Alias _
-        "GetPrivateProfileIntA" (ByVal lpAppName As String, _
-                                 ByVal lpKeyName As String, _
+        "GetPrivateProfileIntA" (<MarshalAs(UnmanagedType.LPStr)> ByVal lpAppName As String, _
+                                 <MarshalAs(UnmanagedType.LPStr)> ByVal lpKeyName As String, _
                                  ByVal nDefault As Integer, _
-                                 ByVal lpFileName As String) As Int32
+                                 <MarshalAs(UnmanagedType.LPStr)> ByVal lpFileName As String) As Int32
 
 
 #End Region

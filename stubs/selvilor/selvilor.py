@@ -135,7 +135,6 @@ class Equipo:
 
     # ---- registers -------------------------------------------------------------------------
     def leer_reg(self, off, n):
-        aj = self.aj
         bloques = {IDENT: self.ident, ESTADO: self.bateria_pol, MEDCFG: lambda: self.medcfg,
                    FDOCFG: lambda: self.fdocfg, FDOEST: self.fdoest}
         base = off & ~0xFF

@@ -310,14 +310,31 @@ static int find_key(lines *L, int start, int end, const char *key, char *buf, si
     return -1;
 }
 
+/* Mono hands the "A" functions UTF-8 and decodes the caller's buffer back as UTF-8, so buffers are cut at
+   a character boundary and counts are of characters (UTF-8 sequences), as the callers' Left(Buffer, n) needs. */
+static uint32_t chars(const char *s, uint32_t bytes)
+{
+    uint32_t n = 0;
+    for (uint32_t i = 0; i < bytes; i++)
+        n += ((unsigned char)s[i] & 0xC0) != 0x80;
+    return n;
+}
+
+static uint32_t fit(const char *s, uint32_t len, uint32_t room)
+{
+    if (len <= room)
+        return len;
+    while (room > 0 && ((unsigned char)s[room] & 0xC0) == 0x80)
+        room--;
+    return room;
+}
+
 static uint32_t copy_out(const char *s, char *buf, uint32_t size)
 {
-    uint32_t n = strlen(s);
-    if (n > size - 1)
-        n = size - 1;
+    uint32_t n = fit(s, strlen(s), size - 1);
     memcpy(buf, s, n);
     buf[n] = 0;
-    return n;
+    return chars(s, n);
 }
 
 uint32_t GetPrivateProfileStringA(const char *app, const char *key, const char *def, char *buf, uint32_t size,
@@ -341,7 +358,7 @@ uint32_t GetPrivateProfileStringA(const char *app, const char *key, const char *
                                                                      : copy_out(dflt, buf, size);
     } else {
         /* the section's key names, each ending in a zero, the list ending in one more; a list that
-           does not fit is cut and gives size - 2 */
+           does not fit is cut to at most size - 2 bytes and ends in two zeros */
         char *all = malloc(1);
         uint32_t total = 0;
         for (int i = s + 1; i < end; i++)
@@ -351,11 +368,12 @@ uint32_t GetPrivateProfileStringA(const char *app, const char *key, const char *
                 memcpy(all + total, k, n);
                 total += n;
             }
-        r = total + 1 <= size ? total : size >= 2 ? size - 2 : 0;
+        r = total + 1 <= size ? total : size >= 2 ? fit(all, total, size - 2) : 0;
         memcpy(buf, all, r);
         buf[r] = 0;
         if (r < total && size >= 2)
-            buf[size - 1] = 0;
+            buf[r + 1] = 0;
+        r = chars(all, r);
         free(all);
     }
     unload(&L);

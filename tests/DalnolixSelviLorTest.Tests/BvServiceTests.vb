@@ -8,8 +8,10 @@ Namespace Dalnolix.SelviLor.Test.Tests
 
     ''' <summary>
     ''' BvService contra el stand-in del SelviLor (stubs/selvilor) a través de los stand-ins de
-    ''' Bluetooth y Winsock (issue 4).
+    ''' Bluetooth y Winsock (issue 4). SELVILOR_RADIO es del proceso: las clases que lo cambian
+    ''' comparten la colección "Radio Bluetooth" y no corren a la vez.
     ''' </summary>
+    <Collection("Radio Bluetooth")>
     Public Class BvServiceTests
         Implements IDisposable
 

@@ -26,6 +26,10 @@ Namespace Dalnolix.SelviLor.Test.Tests
             Public Sub Mouse(ByVal X As Integer, ByVal Y As Integer)
                 OnMouseMove(New MouseEventArgs(MouseButtons.None, 0, X, Y, 0))
             End Sub
+            ''' <summary>Los textos del eje de frecuencia, o del de órdenes.</summary>
+            Public Function Textos(ByVal Ordenes As Boolean) As String
+                Return String.Join(" ", (If(Ordenes, MarcasOrden(), MarcasEjeX())).ConvertAll(Function(M) M.Texto).ToArray())
+            End Function
         End Class
 
         ''' <summary>
@@ -212,11 +216,13 @@ Namespace Dalnolix.SelviLor.Test.Tests
             E.CursorVisible = True
             Assert.True(E.AjustarCursorEnable)
             Assert.Equal(1, Avisos)
-            ' Sube por la ladera del pico más cercano (100 Hz), aunque el de 500 Hz sea mayor.
-            E.CursorFrec = 130
+            ' Va al pico cercano (100 Hz), aunque el de 500 Hz sea mayor; un máximo pequeño (el ruido
+            ' en 120 Hz) no lo detiene.
+            E.Lineas(96) = 0.01
+            E.CursorFrec = 125
             E.AjustarCursor()
             Assert.Equal(100.0!, E.CursorFrec)
-            E.CursorFrec = 440
+            E.CursorFrec = 460
             E.AjustarCursor()
             Assert.Equal(500.0!, E.CursorFrec)
 
@@ -244,9 +250,19 @@ Namespace Dalnolix.SelviLor.Test.Tests
             Assert.True(Double.IsNaN(Celda(T, "Picos", "3")))
         End Sub
 
+        ''' <summary>
+        ''' CPM y órdenes en las tablas; las marcas de los ejes en valores legibles, no en décimos
+        ''' de la vista (0 a 9999 Hz daba 5999, 6999...).
+        ''' </summary>
         <Fact>
-        Public Sub Esp_CpmYOrden()
+        Public Sub Esp_CpmOrdenYMarcas()
             Dim E As EspPrueba = Esp()
+            E.FrecSup = 9999
+            Assert.Equal("0 1000 2000 3000 4000 5000 6000 7000 8000 9000", E.Textos(False))
+            E.FrecInf = 100
+            E.FrecSup = 500
+            Assert.Equal("100 150 200 250 300 350 400 450 500", E.Textos(False))
+            E.AjustarEjeF()
             E.CursorVisible = True
             E.CursorFrec = 25
             E.Rpm = 1500
@@ -256,6 +272,9 @@ Namespace Dalnolix.SelviLor.Test.Tests
             Assert.Equal(1500, Celda(T, "Cursor", "Frecuencia"), 3)
             Assert.Equal(1, Celda(T, "Cursor", "Orden"), 3)
             Assert.Equal(60000, Celda(T, "General", "Fmax"), 3)
+            Assert.Equal("0 10000 20000 30000 40000 50000 60000", E.Textos(False))
+            ' 0 a 40 órdenes: de 5 en 5.
+            Assert.Equal("0X 5X 10X 15X 20X 25X 30X 35X 40X", E.Textos(True))
             ' Las frecuencias se guardan en Hz.
             Assert.Equal(25.0!, E.CursorFrec)
         End Sub

@@ -51,11 +51,11 @@ namespace Dalnolix.SelviLor
 			this.m_FinishEvent = Module.CreateEventA(null, 0, 1, null);
 			this.m_FdoStartEvent = Module.CreateEventA(null, 0, 0, null);
 			this.m_FdoFinishEvent = Module.CreateEventA(null, 0, 1, null);
-			// Paces the keep-alive; Disconnect signals it to end the wait at once.
+			// Paces the keep-alive: never signalled, each wait on it lasts the period.
 			this.m_TimerKA = Module.CreateEventA(null, 0, 0, null);
 
 			// Mono waits at exit for threads blocked in a wait of the kernel32 stand-in: closing the
-			// start events ends both worker loops.
+			// events they wait on ends both worker loops.
 			AppDomain.CurrentDomain.ProcessExit += new EventHandler(this.Terminar);
 			Thread motor = new Thread(new ThreadStart(this.Motor));
 			motor.IsBackground = true;
@@ -70,16 +70,16 @@ namespace Dalnolix.SelviLor
 			this.m_KeepConnected = false;
 			Module.CloseHandle(this.m_StartEvent);
 			Module.CloseHandle(this.m_FdoStartEvent);
+			Module.CloseHandle(this.m_TimerKA);
 		}
 
 		/// <summary>
-		/// Ends the link. Returns at once; OnDisconnected(UserDisconect) follows from the worker.
-		/// Does nothing when not connected.
+		/// Ends the link. Returns at once; the worker closes the link at its next keep-alive (within
+		/// a second) and raises OnDisconnected(UserDisconect). Does nothing when not connected.
 		/// </summary>
-		public unsafe void Disconnect()
+		public void Disconnect()
 		{
 			this.m_KeepConnected = false;
-			Module.SetEvent(this.m_TimerKA);
 		}
 
 		/// <summary>
