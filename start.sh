@@ -2,10 +2,14 @@
 # Starts SelviLor Test under Mono, with a SelviLor stand-in running behind the Bluetooth stand-in first.
 # Arguments go to the program (a .bvt or .bvc to open). Needs DISPLAY (an X server or Xvfb).
 set -eu
-cd "$(dirname "$0")"
-make -s -C stubs/win32
-dotnet build 001_DalnolixSelviLorTest/src -nologo -v q
-export SELVILOR_RADIO="${SELVILOR_RADIO:-$PWD/stubs/radio}"
+raiz="$(cd "$(dirname "$0")" && pwd)"
+make -s -C "$raiz/stubs/win32"
+dotnet build "$raiz/001_DalnolixSelviLorTest/src" -nologo -v q
+export SELVILOR_RADIO="${SELVILOR_RADIO:-$raiz/stubs/radio}"
 mkdir -p "$SELVILOR_RADIO"
-# TODO analyser stand-in start
-MONO_IOMAP=all mono 001_DalnolixSelviLorTest/src/bin/Debug/net48/DalnolixSelviLorTest.exe "$@"
+# The printer stand-in (CUPS with its PDF printer), when installed and run as root.
+if [ "$(id -u)" = 0 ] && command -v cupsd >/dev/null; then "$raiz/stubs/impresora/instalar.sh" >/dev/null; fi
+python3 "$raiz/stubs/selvilor/selvilor.py" --nombre "${SELVILOR_NOMBRE:-SelviLor 1}" --direccion "${SELVILOR_DIRECCION:-0012A1B2C3D4}" &
+analizador=$!
+trap 'kill $analizador 2>/dev/null' EXIT
+MONO_IOMAP=all mono "$raiz/001_DalnolixSelviLorTest/src/bin/Debug/net48/DalnolixSelviLorTest.exe" "$@"
