@@ -52,6 +52,7 @@ Namespace Global.Controles.Espectro.Espectro
         Inherits UserControl
 
 #Region " Tipos "
+        ' El EMousePlace de cada diagrama lleva estos mismos valores.
         Protected Enum Zona
             Fuera = 0
             Grafico = 1

@@ -928,7 +928,8 @@ Namespace Global.Controles.Espectro.Espectro
                 For Each KV As KeyValuePair(Of Etiqueta, Single) In UbicarEtiquetas()
                     T.Agregar(KV.Key.Nombre, TextoF(KV.Value), TextoA(KV.Key.Valor))
                 Next
-                L.Add(T)
+                ' Sin etiquetas ubicadas no hay tabla (el botón que las oculta se deshabilita sin etiquetas).
+                If T.Filas.Count > 0 Then L.Add(T)
             End If
 
             If SelectorVisible Then
