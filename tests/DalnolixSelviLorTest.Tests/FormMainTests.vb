@@ -48,4 +48,22 @@ Public Class FormMainTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub Aplica_la_configuracion_bvc_nombrada_en_la_linea_de_comandos()
+        Dim Archivo As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".bvc")
+        Assert.True(BVCfgService.Save(Archivo, New BVCfgService.MedCfg With {.Magnitud = BVCfgService.MedCfg.EMag.Velocidad,
+            .Analisis = BVCfgService.MedCfg.EAnl.Fdo, .Fmax = 5000, .Lineas = 800, .Fs = 6000, .Muestras = 4096,
+            .Ventana = BVCfgService.MedCfg.EVen.FlatTop, .Promedios = 3, .Sensibilidad = 100, .VelFmin = 5, .EnvFInf = 1000, .EnvFSup = 5000}))
+        Try
+            Using F As New FormMain(New String() {Archivo})
+                F.Show()
+                Application.DoEvents()
+                Assert.Equal({1, 1, 1}, {Control(Of ComboBox)(F, "CB_Variable").SelectedIndex, Control(Of ComboBox)(F, "CB_Anl").SelectedIndex,
+                                         Control(Of ComboBox)(F, "CB_FMax").SelectedIndex})
+            End Using
+        Finally
+            File.Delete(Archivo)
+        End Try
+    End Sub
+
 End Class
