@@ -8,7 +8,7 @@ dotnet build "$raiz/001_DalnolixSelviLorTest/src" -nologo -v q
 export SELVILOR_RADIO="${SELVILOR_RADIO:-$raiz/stubs/radio}"
 mkdir -p "$SELVILOR_RADIO" "$HOME/Desktop"   # Mono's file dialogs fail without a Desktop folder
 # The printer stand-in (CUPS with its PDF printer), when installed and run as root.
-if [ "$(id -u)" = 0 ] && command -v cupsd >/dev/null; then "$raiz/stubs/impresora/instalar.sh" >/dev/null; fi
+if [ "$(id -u)" = 0 ] && command -v cupsd >/dev/null; then "$raiz/stubs/impresora/instalar.sh" >/dev/null 2>&1; fi
 python3 "$raiz/stubs/selvilor/selvilor.py" --nombre "${SELVILOR_NOMBRE:-SelviLor 1}" --direccion "${SELVILOR_DIRECCION:-0012A1B2C3D4}" &
 analizador=$!
 trap 'kill $analizador 2>/dev/null' EXIT

@@ -146,6 +146,20 @@ Namespace Dalnolix.SelviLor.Test.Tests
         End Sub
 
         <Fact>
+        Public Sub FormBuscar_lista_el_SelviLor_de_la_radio()
+            Arrancar()
+            Using F As New FormBuscar()
+                Dim Handle As IntPtr = F.Handle
+                Assert.True(F.Search())
+                Dim Item As ListViewItem = Assert.Single(DirectCast(F.Controls.Find("LV_SelviLors", True)(0), ListView).Items.Cast(Of ListViewItem))
+                Assert.Equal({"SelviLor", "00:12:A1:B2:C3:D4"}, {Item.Text, Item.SubItems(1).Text})
+                ' Sin radio Bluetooth en esta PC.
+                Environment.SetEnvironmentVariable("SELVILOR_RADIO", Path.Combine(m_Radio, "no"))
+                Assert.False(F.Search())
+            End Using
+        End Sub
+
+        <Fact>
         Public Sub Causas_de_desconexion()
             Arrancar()
             ' Una dirección que nadie tiene no responde.
