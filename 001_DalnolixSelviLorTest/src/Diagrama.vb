@@ -3,29 +3,10 @@ Imports System.Collections.Generic
 Namespace Global.Controles.Espectro.Espectro
 
     ''' <summary>
-    ''' Divisiones de la cuadrícula del gráfico.
+    ''' Divisiones de la cuadrícula del gráfico a lo ancho.
     ''' </summary>
     Public Class PropiedadesGrafico
-        Private m_DivisionesX As Integer = 10
-        Private m_DivisionesY As Integer = 4
-
-        Public Property DivisionesX() As Integer
-            Get
-                Return m_DivisionesX
-            End Get
-            Set(ByVal Value As Integer)
-                m_DivisionesX = Value
-            End Set
-        End Property
-
-        Public Property DivisionesY() As Integer
-            Get
-                Return m_DivisionesY
-            End Get
-            Set(ByVal Value As Integer)
-                m_DivisionesY = Value
-            End Set
-        End Property
+        Public ReadOnly DivisionesX As Integer = 10
     End Class
 
     ''' <summary>
@@ -81,6 +62,9 @@ Namespace Global.Controles.Espectro.Espectro
         Protected Const MARCA_SEL2 As Integer = 1
         Protected Const MARCA_PROPIA As Integer = 2
 
+        ' Divisiones de la cuadrícula a lo alto.
+        Protected Const DIVISIONES_Y As Integer = 4
+
         Protected Structure MarcaEje
             Public Valor As Double
             Public Texto As String
@@ -113,17 +97,17 @@ Namespace Global.Controles.Espectro.Espectro
 
         ' Rectángulos de la última disposición (pantalla, impresión o imagen).
         Protected RGrafico As RectangleF
-        Protected REjeX As RectangleF
-        Protected REjeY As RectangleF
-        Protected REjeSup As RectangleF
-        Protected RRef As RectangleF
+        Private REjeX As RectangleF
+        Private REjeY As RectangleF
+        Private REjeSup As RectangleF
+        Private RRef As RectangleF
         ' Las tablas de referencia repartidas en columnas, y el ancho de cada columna.
         Private m_ColTablas As New List(Of List(Of TablaRef))
         Private m_AnchoCol As New List(Of Single)
 
+        ' La de los ejes y las tablas, y la de los títulos de las tablas.
         Protected FuenteEje As New Font("Arial", 7.5F)
-        Protected FuenteTabla As New Font("Arial", 7.5F)
-        Protected FuenteTitulo As New Font("Arial", 7.5F, FontStyle.Bold)
+        Private FuenteTitulo As New Font("Arial", 7.5F, FontStyle.Bold)
 
         Private Shared s_Medida As Graphics = Graphics.FromImage(New Bitmap(1, 1))
 #End Region
@@ -309,9 +293,8 @@ Namespace Global.Controles.Espectro.Espectro
 #Region " Lo que cada diagrama define "
         Protected MustOverride ReadOnly Property VistaXMin() As Single
         Protected MustOverride ReadOnly Property VistaXMax() As Single
-        ''' <summary>Valor de Y en el pixel vertical, y su inversa, sobre RGrafico.</summary>
+        ''' <summary>Pixel vertical del valor V de Y, sobre RGrafico.</summary>
         Protected MustOverride Function YaPixel(ByVal V As Double) As Single
-        Protected MustOverride Function PixelAY(ByVal P As Single) As Single
         Protected MustOverride Function MarcasY() As List(Of MarcaEje)
         Protected MustOverride Function LeyendaEjeX() As String
         Protected MustOverride Sub DibujarDatos(ByVal G As Graphics)
@@ -378,7 +361,7 @@ Namespace Global.Controles.Espectro.Espectro
         ''' Las marcas del eje X en un paso legible que deja a lo sumo DivisionesX divisiones.
         ''' </summary>
         Protected Function MarcasEjeX() As List(Of MarcaEje)
-            Return MarcasX(Redondear((VistaXMax - VistaXMin) * FactorX / Math.Max(1, m_Grafico.DivisionesX)), FactorX, "")
+            Return MarcasX(Redondear((VistaXMax - VistaXMin) * FactorX / m_Grafico.DivisionesX), FactorX, "")
         End Function
 
         ''' <summary>
@@ -424,7 +407,7 @@ Namespace Global.Controles.Espectro.Espectro
             Dim H As Single = FuenteEje.GetHeight(G)
 
             ' Las tablas van una debajo de otra; la que no cabe empieza otra columna.
-            Dim HT As Single = FuenteTabla.GetHeight(G) + 2
+            Dim HT As Single = FuenteEje.GetHeight(G) + 2
             m_ColTablas = New List(Of List(Of TablaRef))
             m_AnchoCol = New List(Of Single)
             Dim Y As Single = 0
@@ -474,16 +457,14 @@ Namespace Global.Controles.Espectro.Espectro
         ''' Disposición de la pantalla, para saber dónde está el mouse.
         ''' </summary>
         Private Sub DisponerPantalla()
-            SyncLock s_Medida
-                Disponer(s_Medida, New RectangleF(0, 0, Me.ClientSize.Width, Me.ClientSize.Height), GetTablas())
-            End SyncLock
+            Disponer(s_Medida, New RectangleF(0, 0, Me.ClientSize.Width, Me.ClientSize.Height), GetTablas())
         End Sub
 
         Private Function ZonaEn(ByVal X As Single, ByVal Y As Single) As Zona
             If RGrafico.Contains(X, Y) Then Return Zona.Grafico
             If REjeX.Contains(X, Y) Then Return Zona.EjeX
             If REjeY.Contains(X, Y) Then Return Zona.EjeY
-            If EjeSupVisible AndAlso REjeSup.Contains(X, Y) Then Return Zona.EjeSup
+            If REjeSup.Contains(X, Y) Then Return Zona.EjeSup
             If RRef.Contains(X, Y) Then Return Zona.Referencia
             Return Zona.Fuera
         End Function
@@ -668,7 +649,7 @@ Namespace Global.Controles.Espectro.Espectro
             Dim Anchos As New List(Of Single)
             For Each F As String() In T.Filas
                 For c As Integer = 0 To F.Length - 1
-                    Dim A As Single = G.MeasureString(F(c), FuenteTabla).Width + 6
+                    Dim A As Single = G.MeasureString(F(c), FuenteEje).Width + 6
                     If c >= Anchos.Count Then Anchos.Add(A) Else Anchos(c) = Math.Max(Anchos(c), A)
                 Next
             Next
@@ -678,7 +659,7 @@ Namespace Global.Controles.Espectro.Espectro
         Private Sub DibujarTablas(ByVal G As Graphics)
             If RRef.Width <= 0 Then Return
             G.SetClip(RRef, Drawing2D.CombineMode.Intersect)
-            Dim H As Single = FuenteTabla.GetHeight(G) + 2
+            Dim H As Single = FuenteEje.GetHeight(G) + 2
             Dim X0 As Single = RRef.Left
             For k As Integer = 0 To m_ColTablas.Count - 1
                 Dim W As Single = m_AnchoCol(k)
@@ -692,7 +673,7 @@ Namespace Global.Controles.Espectro.Espectro
                     For Each F As String() In T.Filas
                         Dim X As Single = X0
                         For c As Integer = 0 To F.Length - 1
-                            G.DrawString(F(c), FuenteTabla, Brushes.Black, X + 2, Yf + 1)
+                            G.DrawString(F(c), FuenteEje, Brushes.Black, X + 2, Yf + 1)
                             X += Anchos(c)
                         Next
                         Yf += H
@@ -766,10 +747,10 @@ Namespace Global.Controles.Espectro.Espectro
 
 #Region " Copia e impresión "
         ''' <summary>
-        ''' Las tablas de referencia como texto: el título y cada fila con sus celdas separadas por
-        ''' tabulador, y una línea en blanco entre tablas.
+        ''' Pone las tablas de referencia en el portapapeles como texto: el título y cada fila con sus
+        ''' celdas separadas por tabulador, y una línea en blanco entre tablas.
         ''' </summary>
-        Public Function TablasTexto() As String
+        Public Sub CopiarTablas()
             Dim SB As New System.Text.StringBuilder
             For Each T As TablaRef In GetTablas()
                 SB.AppendLine(T.Titulo)
@@ -778,11 +759,7 @@ Namespace Global.Controles.Espectro.Espectro
                 Next
                 SB.AppendLine()
             Next
-            Return SB.ToString
-        End Function
-
-        Public Sub CopiarTablas()
-            Clipboard.SetDataObject(TablasTexto(), True)
+            Clipboard.SetDataObject(SB.ToString, True)
         End Sub
 
         Public Sub CopiarImagen()

@@ -44,31 +44,14 @@ Namespace Global.Controles.Espectro.Espectro
         ''' Una etiqueta del espectro. El diagrama la ubica en GetFrecuencia (no la ubica si es
         ''' negativa), escribe allí su Nombre y le asigna en Valor la amplitud del espectro.
         ''' </summary>
-        Public Class Etiqueta
-            Private m_Valor As Single
-
-            Public Overridable Function GetFrecuencia(ByVal RpmValida As Boolean, ByVal Rpm As Single) As Single
-                Return -1
-            End Function
-
-            Public Overridable ReadOnly Property Nombre() As String
-                Get
-                    Return ""
-                End Get
-            End Property
-
-            Public Overridable Property Valor() As Single
-                Get
-                    Return m_Valor
-                End Get
-                Set(ByVal Value As Single)
-                    m_Valor = Value
-                End Set
-            End Property
+        Public MustInherit Class Etiqueta
+            Public MustOverride Function GetFrecuencia(ByVal RpmValida As Boolean, ByVal Rpm As Single) As Single
+            Public MustOverride ReadOnly Property Nombre() As String
+            Public MustOverride Property Valor() As Single
         End Class
 
         ''' <summary>
-        ''' Las etiquetas del diagrama; cada cambio se avisa al diagrama.
+        ''' Las etiquetas del diagrama; Add y Clear se avisan al diagrama.
         ''' </summary>
         Public Class ColeccionEtiquetas
             Inherits System.Collections.ObjectModel.Collection(Of Etiqueta)
@@ -81,16 +64,6 @@ Namespace Global.Controles.Espectro.Espectro
 
             Protected Overrides Sub InsertItem(ByVal index As Integer, ByVal item As Etiqueta)
                 MyBase.InsertItem(index, item)
-                m_Diagrama.EtiquetasCambiaron()
-            End Sub
-
-            Protected Overrides Sub SetItem(ByVal index As Integer, ByVal item As Etiqueta)
-                MyBase.SetItem(index, item)
-                m_Diagrama.EtiquetasCambiaron()
-            End Sub
-
-            Protected Overrides Sub RemoveItem(ByVal index As Integer)
-                MyBase.RemoveItem(index)
                 m_Diagrama.EtiquetasCambiaron()
             End Sub
 
@@ -442,7 +415,6 @@ Namespace Global.Controles.Espectro.Espectro
             Set(ByVal Value As Boolean)
                 If Value = m_CursorArmVisible Then Return
                 m_CursorArmVisible = Value
-                If Value AndAlso m_CursorArmFrec <= 0 Then m_CursorArmFrec = 0.1F * m_FrecSup
                 If Value Then m_CursorArmFrec = EnVista(m_CursorArmFrec, 0.1)
                 RaiseEvent OnCursorArmVisibleChanged()
                 Redibujar()
@@ -546,7 +518,7 @@ Namespace Global.Controles.Espectro.Espectro
         Public Sub AjustarCursor()
             If Not AjustarCursorEnable Then Return
             Dim L As Single() = m_Lineas
-            Dim k As Integer = Math.Max(1, CInt((m_FrecSup - m_FrecInf) / Math.Max(1, Grafico.DivisionesX) / 2 / DeltaF()))
+            Dim k As Integer = Math.Max(1, CInt((m_FrecSup - m_FrecInf) / Grafico.DivisionesX / 2 / DeltaF()))
             Dim i As Integer = Math.Max(0, Math.Min(L.Length - 1, Indice(m_CursorFrec)))
             Do
                 Dim j As Integer = i
@@ -707,13 +679,8 @@ Namespace Global.Controles.Espectro.Espectro
             Return L
         End Function
 
-        Private Function FactorF() As Single
-            If m_UnidadF = UndFrec.Cpm Then Return 60
-            Return 1
-        End Function
-
         Private Function TextoF(ByVal F As Double) As String
-            Return ConUnidad(Num(F * FactorF()), GetUnidadFrec())
+            Return ConUnidad(Num(F * FactorX), GetUnidadFrec())
         End Function
 
         Private Function TextoA(ByVal A As Double) As String
@@ -756,7 +723,8 @@ Namespace Global.Controles.Espectro.Espectro
             Return CSng(Math.Max(-100000, Math.Min(100000, RGrafico.Bottom - Fr * RGrafico.Height)))
         End Function
 
-        Protected Overrides Function PixelAY(ByVal P As Single) As Single
+        ''' <summary>Valor de Y en el pixel vertical P (la inversa de YaPixel).</summary>
+        Private Function PixelAY(ByVal P As Single) As Single
             Dim Fr As Double = (RGrafico.Bottom - P) / RGrafico.Height
             If Logaritmica() Then Return CSng(m_EjeYLogMin * Math.Pow(m_EjeYLogMax / m_EjeYLogMin, Fr))
             Return CSng(Fr * EjeYMax)
@@ -770,9 +738,8 @@ Namespace Global.Controles.Espectro.Espectro
                     L.Add(New MarcaEje(V, NumEje(V, V)))
                 Next
             Else
-                Dim N As Integer = Math.Max(1, Grafico.DivisionesY)
-                Dim Paso As Double = EjeYMax / N
-                For i As Integer = 0 To N
+                Dim Paso As Double = EjeYMax / DIVISIONES_Y
+                For i As Integer = 0 To DIVISIONES_Y
                     L.Add(New MarcaEje(i * Paso, NumEje(i * Paso, Paso)))
                 Next
             End If
@@ -781,7 +748,8 @@ Namespace Global.Controles.Espectro.Espectro
 
         Protected Overrides ReadOnly Property FactorX() As Double
             Get
-                Return FactorF()
+                If m_UnidadF = UndFrec.Cpm Then Return 60
+                Return 1
             End Get
         End Property
 

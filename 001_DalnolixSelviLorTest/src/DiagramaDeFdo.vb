@@ -449,15 +449,10 @@ Namespace Global.Controles.Espectro.Espectro
             Return CSng(Math.Max(-100000, Math.Min(100000, Y)))
         End Function
 
-        Protected Overrides Function PixelAY(ByVal P As Single) As Single
-            Return CSng(EjeYMax * (1 - (P - RGrafico.Top) / (RGrafico.Height / 2)))
-        End Function
-
         Protected Overrides Function MarcasY() As List(Of MarcaEje)
             Dim L As New List(Of MarcaEje)
-            Dim N As Integer = Math.Max(2, Grafico.DivisionesY)
-            Dim Paso As Double = 2 * EjeYMax / N
-            For i As Integer = 0 To N
+            Dim Paso As Double = 2 * EjeYMax / DIVISIONES_Y
+            For i As Integer = 0 To DIVISIONES_Y
                 Dim V As Double = -EjeYMax + i * Paso
                 L.Add(New MarcaEje(V, NumEje(V, Paso)))
             Next

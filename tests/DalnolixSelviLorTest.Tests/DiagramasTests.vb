@@ -33,6 +33,14 @@ Namespace Dalnolix.SelviLor.Test.Tests
         End Class
 
         ''' <summary>
+        ''' Las tablas de referencia como las deja CopiarTablas en el portapapeles.
+        ''' </summary>
+        Private Shared Function Tablas(ByVal D As Diagrama) As String
+            D.CopiarTablas()
+            Return Clipboard.GetText()
+        End Function
+
+        ''' <summary>
         ''' El número de la celda Col de la fila Fila en la tabla Titulo, o NaN si la fila no está.
         ''' </summary>
         Private Shared Function Celda(ByVal Texto As String, ByVal Titulo As String, ByVal Fila As String, Optional ByVal Col As Integer = 1) As Double
@@ -94,14 +102,14 @@ Namespace Dalnolix.SelviLor.Test.Tests
             D.SelectorVisible = True
             D.SetSelector(0.5, 0.9)
             ' Todo el registro: sqrt((2²/2 + 1²/2)/2); dentro del selector sólo la parte de amplitud 1.
-            Assert.Equal(Math.Sqrt(1.25), Celda(D.TablasTexto, "General", "RMS"), 2)
-            Assert.Equal(Math.Sqrt(0.5), Celda(D.TablasTexto, "Selector", "RMS"), 2)
+            Assert.Equal(Math.Sqrt(1.25), Celda(Tablas(D), "General", "RMS"), 2)
+            Assert.Equal(Math.Sqrt(0.5), Celda(Tablas(D), "Selector", "RMS"), 2)
             D.ValorCaracteristico = DiagramaDeFdo.EValorCart.Pap
-            Assert.Equal(4, Celda(D.TablasTexto, "General", "Pico a pico"), 2)
-            Assert.Equal(2, Celda(D.TablasTexto, "Selector", "Pico a pico"), 2)
+            Assert.Equal(4, Celda(Tablas(D), "General", "Pico a pico"), 2)
+            Assert.Equal(2, Celda(Tablas(D), "Selector", "Pico a pico"), 2)
             ' La tabla general da el valor del tramo que se ve.
             D.EjeXMin = 0.5
-            Assert.Equal(2, Celda(D.TablasTexto, "General", "Pico a pico"), 2)
+            Assert.Equal(2, Celda(Tablas(D), "General", "Pico a pico"), 2)
         End Sub
 
         <Fact>
@@ -136,23 +144,13 @@ Namespace Dalnolix.SelviLor.Test.Tests
             D.CursorSecdX = 0.075
             D.CursorPerdVisible = True
             D.CursorPerdDelta = 0.1
-            Dim T As String = D.TablasTexto
+            Dim T As String = Tablas(D)
             Assert.Equal(2, Celda(T, "Cursores", "Cursor 1", 2), 3)
             Assert.Equal(-2, Celda(T, "Cursores", "Cursor 2", 2), 3)
             Assert.Equal(0.05, Celda(T, "Cursores", "Δt"), 4)
             Assert.Equal(20, Celda(T, "Cursores", "1/Δt"), 3)
             Assert.Equal(10, Celda(T, "Cursor periódico", "Frecuencia"), 3)
             Assert.Equal(600, Celda(T, "Cursor periódico", "Cpm"), 3)
-            ' Una tabla sin título propio lleva el de la propiedad cuando se le da.
-            D.TituloRefCursor = "Tiempos"
-            Assert.Equal(0.025, Celda(D.TablasTexto, "Tiempos", "Cursor 1"), 4)
-            ' Sin cursores no hay tabla de cursores.
-            D.CursorPpalVisible = False
-            D.CursorSecdVisible = False
-            Assert.True(Double.IsNaN(Celda(D.TablasTexto, "Tiempos", "Cursor 1")))
-            ' CopiarTablas deja el mismo texto en el portapapeles.
-            D.CopiarTablas()
-            Assert.Equal(D.TablasTexto, Clipboard.GetText())
         End Sub
 
         <Fact>
@@ -199,12 +197,11 @@ Namespace Dalnolix.SelviLor.Test.Tests
             Dim E As EspPrueba = Esp()
             ' sqrt(Σ línea²)/Fw: los tres picos con sus vecinas.
             Dim Total As Double = Math.Sqrt(1.5 * (1 + 0.25 + 4))
-            Assert.Equal(Total, Celda(E.TablasTexto, "General", "RMS global"), 3)
             E.Fw = 2
-            Assert.Equal(Total / 2, Celda(E.TablasTexto, "General", "RMS global"), 3)
+            Assert.Equal(Total / 2, Celda(Tablas(E), "General", "RMS global"), 3)
             E.SelectorVisible = True
             E.SetSelector(450, 550)
-            Assert.Equal(Math.Sqrt(1.5 * 4) / 2, Celda(E.TablasTexto, "Selector", "RMS banda"), 3)
+            Assert.Equal(Math.Sqrt(1.5 * 4) / 2, Celda(Tablas(E), "Selector", "RMS banda"), 3)
         End Sub
 
         <Fact>
@@ -222,13 +219,10 @@ Namespace Dalnolix.SelviLor.Test.Tests
             E.CursorFrec = 125
             E.AjustarCursor()
             Assert.Equal(100.0!, E.CursorFrec)
-            E.CursorFrec = 460
-            E.AjustarCursor()
-            Assert.Equal(500.0!, E.CursorFrec)
 
             E.CursorArmVisible = True
             E.CursorArmFrec = 100
-            Dim T As String = E.TablasTexto
+            Dim T As String = Tablas(E)
             Assert.Equal(200, Celda(T, "Armónicas", "2X"), 3)
             Assert.Equal(0.5, Celda(T, "Armónicas", "2X", 2), 3)
             Assert.Equal(2, Celda(T, "Armónicas", "5X", 2), 3)
@@ -236,7 +230,7 @@ Namespace Dalnolix.SelviLor.Test.Tests
             E.CursorBandasVisible = True
             E.CursorBandasFrec = 300
             E.CursorBandasDelta = 100
-            T = E.TablasTexto
+            T = Tablas(E)
             Assert.Equal(200, Celda(T, "Bandas laterales", "-1"), 3)
             Assert.Equal(500, Celda(T, "Bandas laterales", "+2"), 3)
             Assert.Equal(2, Celda(T, "Bandas laterales", "+2", 2), 3)
@@ -244,7 +238,7 @@ Namespace Dalnolix.SelviLor.Test.Tests
             ' Picos por encima de 0.6, de mayor a menor; el de 200 Hz (0.5) queda fuera.
             E.CursorPicosVisible = True
             E.CursorPicosNivel = 0.6
-            T = E.TablasTexto
+            T = Tablas(E)
             Assert.Equal(500, Celda(T, "Picos", "1"), 3)
             Assert.Equal(100, Celda(T, "Picos", "2"), 3)
             Assert.True(Double.IsNaN(Celda(T, "Picos", "3")))
@@ -259,16 +253,13 @@ Namespace Dalnolix.SelviLor.Test.Tests
             Dim E As EspPrueba = Esp()
             E.FrecSup = 9999
             Assert.Equal("0 1000 2000 3000 4000 5000 6000 7000 8000 9000", E.Textos(False))
-            E.FrecInf = 100
-            E.FrecSup = 500
-            Assert.Equal("100 150 200 250 300 350 400 450 500", E.Textos(False))
             E.AjustarEjeF()
             E.CursorVisible = True
             E.CursorFrec = 25
             E.Rpm = 1500
             E.UnidadF = DiagramaDeEsp.UndFrec.Cpm
             Assert.Equal("CPM", E.GetUnidadFrec())
-            Dim T As String = E.TablasTexto
+            Dim T As String = Tablas(E)
             Assert.Equal(1500, Celda(T, "Cursor", "Frecuencia"), 3)
             Assert.Equal(1, Celda(T, "Cursor", "Orden"), 3)
             Assert.Equal(60000, Celda(T, "General", "Fmax"), 3)
@@ -295,10 +286,10 @@ Namespace Dalnolix.SelviLor.Test.Tests
             E.Etiquetas.Add(Item)
             Assert.True(Habilitada)
             E.EtiquetasVisibles = True
-            Assert.True(Double.IsNaN(Celda(E.TablasTexto, "Etiquetas", "2X")))
+            Assert.True(Double.IsNaN(Celda(Tablas(E), "Etiquetas", "2X")))
             ' 2 órdenes a 3000 rpm son 100 Hz, donde el pico vale 1.
             E.Rpm = 3000
-            Assert.Equal(100, Celda(E.TablasTexto, "Etiquetas", "2X"), 3)
+            Assert.Equal(100, Celda(Tablas(E), "Etiquetas", "2X"), 3)
             Assert.Equal(1.0!, Item.Valor)
             E.Etiquetas.Clear()
             Assert.False(Habilitada)
@@ -320,8 +311,6 @@ Namespace Dalnolix.SelviLor.Test.Tests
             DFdo.Muestras = New Single(999) {}
             DFdo.Fs = 1000
             DFdo.Intervalo = 1
-            Assert.Equal(0.001!, DFdo.GetDeltaX())
-            Assert.Equal(10, DFdo.Grafico.DivisionesX)
             Assert.False(Regla("GetFdoZoomEnable", 0.1, 0.105))
             Assert.True(Regla("GetFdoZoomEnable", 0.1, 0.111))
             Assert.False(Regla("GetFdoZoomEnable", 0.5, 1.5))

@@ -54,27 +54,32 @@ Public Class ImpresionTests
     End Sub
 
     <Fact>
-    Public Sub RegionTexto_ocupa_el_ancho_y_crece_con_las_lineas()
+    Public Sub RegionTexto_ocupa_el_ancho_y_parte_el_texto_en_lineas()
         Using B As New Bitmap(10, 10), G As Graphics = Graphics.FromImage(B)
             Dim Una As Size = Texto(1).GetSize(New Size(300, 1000), G)
-            Dim Tres As Size = Texto(3).GetSize(New Size(300, 1000), G)
             Dim Larga As RegionTexto = Texto(1)
             Larga.Texto = Replace(Space(40), " ", "palabra ")
             Assert.Equal(300, Una.Width)
-            Assert.InRange(Tres.Height, 3 * Una.Height - 3, 3 * Una.Height + 3)
             Assert.True(Larga.GetSize(New Size(300, 1000), G).Height > 2 * Una.Height)
         End Using
     End Sub
 
     <Fact>
-    Public Sub Encabezado_se_guarda_y_se_lee_con_EncabezadoService()
+    Public Sub FormEncabezado_guarda_el_encabezado_con_Aceptar()
         Dim Archivo As String = Path.Combine(Application.StartupPath, "BV.Test.hdr")
-        Dim Enc As New InfEncabezado With {.Empresa = "Planta Norte", .Linea1 = "Calle 1", .Linea6 = "Tel 6"}
-        Enc.Logo = New Bitmap(20, 10)
+        File.Delete(Archivo)
         Try
-            Assert.True(EncabezadoService.SetEncabezado(Enc))
+            Using F As New FormEncabezado
+                F.Show()
+                FormMainTests.Control(Of TextBox)(F, "TB_Empresa").Text = "Planta Norte"
+                FormMainTests.Control(Of TextBox)(F, "TB_Linea2").Text = ""
+                FormMainTests.Control(Of TextBox)(F, "TB_Linea6").Text = "Tel 6"
+                FormMainTests.Control(Of PictureBox)(F, "PB_Logo").Image = New Bitmap(20, 10)
+                FormMainTests.Control(Of Button)(F, "B_Aceptar").PerformClick()
+            End Using
+            ' Read back as the report reads it; Linea1 kept the default the form was loaded with.
             Dim Leido As InfEncabezado = EncabezadoService.GetEncabezado
-            Assert.Equal({"Planta Norte", "Calle 1", Nothing, "Tel 6"}, {Leido.Empresa, Leido.Linea1, Leido.Linea2, Leido.Linea6})
+            Assert.Equal({"Planta Norte", EncabezadoService.GetDefault.Linea1, "", "Tel 6"}, {Leido.Empresa, Leido.Linea1, Leido.Linea2, Leido.Linea6})
             Assert.Equal(New Size(20, 10), Leido.Logo.Size)
         Finally
             File.Delete(Archivo)

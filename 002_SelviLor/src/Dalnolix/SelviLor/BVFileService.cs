@@ -1,5 +1,6 @@
 using System;
 using System.IO;
+using System.Reflection;
 using System.Text;
 using Dalnolix.SelviLor.Test.Entitys;
 
@@ -109,6 +110,7 @@ namespace Dalnolix.SelviLor
 		/// </summary>
 		public static bool Read(string FileName, Analisis A, FdoInfo FI, EspInfo EI)
 		{
+			// The file is read into new objects, copied over only once all of it has been read.
 			Analisis a = new Analisis();
 			FdoInfo fi = new FdoInfo();
 			EspInfo ei = new EspInfo();
@@ -183,55 +185,22 @@ namespace Dalnolix.SelviLor
 				return false;
 			}
 
-			A.Fecha = a.Fecha;
-			A.Magnitud = a.Magnitud;
-			A.Muestras = a.Muestras;
-			A.Fs = a.Fs;
-			A.Lineas = a.Lineas;
-			A.Fmax = a.Fmax;
-			A.Fw = a.Fw;
-			A.Rpm = a.Rpm;
-			A.Promedios = a.Promedios;
-
-			FI.EjeXMin = fi.EjeXMin;
-			FI.EjeXMax = fi.EjeXMax;
-			FI.EjeYMax = fi.EjeYMax;
-			FI.SelectorVisible = fi.SelectorVisible;
-			FI.SelectorX1 = fi.SelectorX1;
-			FI.SelectorX2 = fi.SelectorX2;
-			FI.CursorPpalVisible = fi.CursorPpalVisible;
-			FI.CursorPpalX = fi.CursorPpalX;
-			FI.CursorSecdVisible = fi.CursorSecdVisible;
-			FI.CursorSecdX = fi.CursorSecdX;
-			FI.CursorPerdVisible = fi.CursorPerdVisible;
-			FI.CursorPerdX = fi.CursorPerdX;
-			FI.CursorPerdDelta = fi.CursorPerdDelta;
-
-			EI.EjeYMax = ei.EjeYMax;
-			EI.EjeYLogMax = ei.EjeYLogMax;
-			EI.EjeYLogMin = ei.EjeYLogMin;
-			EI.FrecInf = ei.FrecInf;
-			EI.FrecSup = ei.FrecSup;
-			EI.SelectorVisible = ei.SelectorVisible;
-			EI.SelectorFinf = ei.SelectorFinf;
-			EI.SelectorFsup = ei.SelectorFsup;
-			EI.CursorVisible = ei.CursorVisible;
-			EI.CursorFrec = ei.CursorFrec;
-			EI.CursorArmVisible = ei.CursorArmVisible;
-			EI.CursorArmFrec = ei.CursorArmFrec;
-			EI.CursorBandasVisible = ei.CursorBandasVisible;
-			EI.CursorBandasFrec = ei.CursorBandasFrec;
-			EI.CursorBandasDelta = ei.CursorBandasDelta;
-			EI.CursorPicosVisible = ei.CursorPicosVisible;
-			EI.CursorPicosNivel = ei.CursorPicosNivel;
-			EI.OrdenVisible = ei.OrdenVisible;
-			EI.UnidadFrecHz = ei.UnidadFrecHz;
-			EI.EscalaAmpLineal = ei.EscalaAmpLineal;
-			EI.EtiquetasVisibles = ei.EtiquetasVisibles;
+			Copiar(a, A);
+			Copiar(fi, FI);
+			Copiar(ei, EI);
 			foreach (Etiqueta E in ei.Etiquetas)
 				EI.Etiquetas.Add(E);
 
 			return true;
+		}
+
+		/// <summary>
+		/// Copies every property with a setter (all that the file holds) from De to A.
+		/// </summary>
+		private static void Copiar(object De, object A)
+		{
+			foreach (PropertyInfo P in De.GetType().GetProperties())
+				if (P.CanWrite) P.SetValue(A, P.GetValue(De, null), null);
 		}
 
 		private static void EscribirArray(BinaryWriter W, float[] V)
