@@ -14,22 +14,23 @@ using System.Runtime.InteropServices;
 /// Addresses:
 ///   0x00000000 + slot   sample memory. Each slot is one 24-bit sample, most significant byte first
 ///                       (U24); a read of n bytes at slot s gives the bytes from byte 3 * s on.
-///   0x01000000 + offset registers, by byte:
+///   0x01000000 + offset registers, each read or written whole:
 ///     0x000 IDENT  (R, 72)  name (32 bytes ASCII), hard, soft, model, serial number (0 when not
 ///                           calibrated), memory size (slots), slots taken by stored tests, channels,
 ///                           calibration of channels 1-3 (float, counts per mV at the input).
 ///     0x100 ESTADO (R, 20)  battery charge (%), battery (mV), polarisation of channels 1-3 (float V).
 ///     0x200 MANDO  (W, 4)   1 start a session, 2 start the capture set in FDOCFG, 3 stop it.
-///     0x300 MEDCFG (R/W, 88) velocity shift; velocity integrator pole (Q23, GetFactorDeInt);
+///     0x300 MEDCFG (W, 88)  velocity shift; velocity integrator pole (Q23, GetFactorDeInt);
 ///                           velocity high-pass, envelope high-pass and envelope low-pass, each
 ///                           b0 b1 b2 and the two feedback terms (Q22, FiltroCfg); envelope decay
 ///                           (Q23, GetFactorDeAmort); sensitivities of channels 1-3 (float mV/g);
 ///                           enabled magnitudes (BvService.Mag). All at 24 kHz.
-///     0x400 FDOCFG (R/W, 108) GFDOConfig.
+///     0x400 FDOCFG (W, 108) GFDOConfig.
 ///     0x500 FDOEST (R, 12)  state (0 idle, 1 measuring, 2 samples ready, 3 stopped), measuring
 ///                           progress (%), overload bits (bit k for region k of GFDOConfig).
 /// Acceleration and envelope samples are counts of the input (g * sensitivity * calibration);
-/// velocity is the acceleration counts summed at 24 kHz, shifted right by the velocity shift.
+/// velocity is the acceleration counts integrated at 24 kHz (MEDCFG's integrator and high-pass),
+/// shifted right by the velocity shift.
 /// </summary>
 internal static unsafe partial class Module
 {
@@ -113,7 +114,6 @@ internal static unsafe partial class Module
     public static int ba(RWM* rwm, long BTAddr, uint TimeOut)
     {
         WSAData wsa;
-        Module.RwmClose(rwm);
         if (Module.WSAStartup(0x0202, &wsa) != 0)
         {
             return CX_LOCAL;
@@ -175,7 +175,7 @@ internal static unsafe partial class Module
         int to = RX_TIMEOUT_MS;
         Module.setsockopt(s, SOL_SOCKET, SO_RCVTIMEO, (sbyte*)&to, 4);
         Module.setsockopt(s, SOL_SOCKET, SO_SNDTIMEO, (sbyte*)&to, 4);
-        *(int*)((IntPtr)rwm + 2048) = (int)s;
+        rwm->socket = (int)s;
         return CX_OK;
     }
 
@@ -184,7 +184,7 @@ internal static unsafe partial class Module
         int enviados = 0;
         while (enviados < len)
         {
-            int r = Module.send((uint)(*(int*)((IntPtr)rwm + 2048)), (sbyte*)(ptr + enviados), len - enviados, 0);
+            int r = Module.send((uint)rwm->socket, (sbyte*)(ptr + enviados), len - enviados, 0);
             if (r <= 0)
             {
                 return false;
@@ -209,7 +209,7 @@ internal static unsafe partial class Module
     public static bool bc(RWM* rwm, void* ptr, uint address, ushort n)
     {
         byte* b = (byte*)rwm;
-        if (n > 2047 || *(int*)((IntPtr)rwm + 2048) == -1)
+        if (n > 2047 || rwm->socket == -1)
         {
             return false;
         }
@@ -234,7 +234,7 @@ internal static unsafe partial class Module
     public static bool bd(RWM* rwm, void* ptr, uint address, ushort n)
     {
         byte* b = (byte*)rwm;
-        if (n > 2041 || *(int*)((IntPtr)rwm + 2048) == -1)
+        if (n > 2041 || rwm->socket == -1)
         {
             return false;
         }

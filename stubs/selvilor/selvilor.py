@@ -34,17 +34,13 @@ import time
 DEFAULTS = {
     "nombre": "SelviLor",
     "direccion": "0012A1B2C3D4",
-    "puerto": "0",               # loopback TCP port, 0 = any free one
     "radio": os.environ.get("SELVILOR_RADIO", ""),
     "serie": "1234",             # 0 = not calibrated
     "hard": "3",
     "soft": "98",
     "modelo": "398",
     "memoria": "524288",         # sample slots
-    "ensayos": "1000",           # slots taken by stored tests
     "canales": "3",
-    "calibracion": "1048.576",   # ADC counts per mV (2^23 counts = 8 V)
-    "sensor": "100",             # sensitivity of the sensor fitted, mV/g
     "bateria": "7900",           # mV; the charge % follows from it (6800 mV = 0 %, 8400 mV = 100 %)
     "polarizacion": "12.0",      # V, one value for all channels or three separated by commas
     "tonos": "100:1",            # frequency Hz : amplitude g peak, separated by commas
@@ -52,6 +48,9 @@ DEFAULTS = {
     "mudo": "0",                 # 1 = read the requests but answer nothing
 }
 
+ENSAYOS = 1000           # slots taken by the stored tests
+CALIBRACION = 1048.576   # ADC counts per mV (2^23 counts = 8 V)
+SENSOR = 100.0           # sensitivity of the sensor fitted, mV/g
 BASE_REG = 0x01000000
 IDENT, ESTADO, MANDO, MEDCFG, FDOCFG, FDOEST = 0x000, 0x100, 0x200, 0x300, 0x400, 0x500
 FS = 24000.0
@@ -72,7 +71,8 @@ class Ajustes:
         while i < len(argv):
             k = argv[i]
             if not k.startswith("--") or i + 1 >= len(argv):
-                sys.exit("uso: selvilor.py [--<clave> <valor>]... [--config archivo]")
+                sys.exit("uso: selvilor.py [--<clave> <valor>]... [--config archivo]\nclaves: "
+                         + ", ".join(DEFAULTS))
             k = k[2:]
             if k == "config":
                 self.archivo = argv[i + 1]
@@ -133,23 +133,19 @@ class Equipo:
         self.captura = None
         self.detener = threading.Event()
 
-    # ---- registers -------------------------------------------------------------------------
+    # ---- registers (read and written whole) ------------------------------------------------
     def leer_reg(self, off, n):
-        bloques = {IDENT: self.ident, ESTADO: self.bateria_pol, MEDCFG: lambda: self.medcfg,
-                   FDOCFG: lambda: self.fdocfg, FDOEST: self.fdoest}
-        base = off & ~0xFF
-        if base not in bloques:
+        bloques = {IDENT: self.ident, ESTADO: self.bateria_pol, FDOEST: self.fdoest}
+        if off not in bloques:
             return None
-        datos = bloques[base]()
-        off -= base
-        return datos[off:off + n] if off + n <= len(datos) else None
+        datos = bloques[off]()
+        return datos if n == len(datos) else None
 
     def ident(self):
         aj = self.aj
-        cal = aj.f("calibracion")
         return struct.pack("<32s7i3f", aj["nombre"].encode("ascii", "replace")[:31], aj.i("hard"),
                            aj.i("soft"), aj.i("modelo"), aj.i("serie"), aj.i("memoria"),
-                           aj.i("ensayos"), aj.i("canales"), cal, cal, cal)
+                           ENSAYOS, aj.i("canales"), CALIBRACION, CALIBRACION, CALIBRACION)
 
     def bateria_pol(self):
         mv = self.aj.i("bateria")
@@ -162,30 +158,29 @@ class Equipo:
         pct = 0
         if self.estado == 1:
             pct = min(100, int(100 * (time.monotonic() - self.t0) / self.dur))
-            if pct >= 100 and self.captura is not None and not self.captura.is_alive():
+            if pct >= 100 and not self.captura.is_alive():
                 self.estado = 2
         elif self.estado == 2:
             pct = 100
         return struct.pack("<3i", self.estado, pct, self.ovf)
 
     def escribir_reg(self, off, datos):
-        base = off & ~0xFF
-        rel = off - base
-        if base == MANDO and rel == 0 and len(datos) == 4:
+        largo = {MANDO: 4, MEDCFG: len(self.medcfg), FDOCFG: len(self.fdocfg)}
+        if off not in largo:
+            return 2
+        if len(datos) != largo[off]:
+            return 1
+        if off == MANDO:
             return self.mando(struct.unpack("<i", datos)[0])
-        for reg, attr in ((MEDCFG, "medcfg"), (FDOCFG, "fdocfg")):
-            if base == reg:
-                viejo = getattr(self, attr)
-                if rel + len(datos) > len(viejo):
-                    return 1
-                setattr(self, attr, viejo[:rel] + datos + viejo[rel + len(datos):])
-                if reg == MEDCFG:
-                    c = struct.unpack("<2i15i1i3f1i", self.medcfg)
-                    log("configuracion: desplazamiento %d, integrador %d, filtro vel %s, env alto %s, "
-                        "env bajo %s, decaimiento %d, sensibilidad %.2f %.2f %.2f mV/g, magnitudes %d"
-                        % (c[0], c[1], c[2:7], c[7:12], c[12:17], c[17], c[18], c[19], c[20], c[21]))
-                return 0
-        return 2
+        if off == FDOCFG:
+            self.fdocfg = datos
+            return 0
+        self.medcfg = datos
+        c = struct.unpack("<2i15i1i3f1i", datos)
+        log("configuracion: desplazamiento %d, integrador %d, filtro vel %s, env alto %s, "
+            "env bajo %s, decaimiento %d, sensibilidad %.2f %.2f %.2f mV/g, magnitudes %d"
+            % (c[0], c[1], c[2:7], c[7:12], c[12:17], c[17], c[18], c[19], c[20], c[21]))
+        return 0
 
     def mando(self, m):
         if m == 1:
@@ -227,7 +222,7 @@ class Equipo:
             if ":" in t:
                 f, a = t.split(":")
                 tonos.append((float(f), float(a)))
-        escala = aj.f("sensor") * aj.f("calibracion")        # ADC counts per g
+        escala = SENSOR * CALIBRACION        # ADC counts per g
         ruido = aj.f("ruido") * escala
         for ch in range(3):
             r = reg[3 * ch:3 * ch + 3]
@@ -249,17 +244,8 @@ class Equipo:
 
     def canal(self, ch, r, c, tonos, escala, ruido, detener):
         rnd = random.Random()
-        (na, fda, pa), (nv, fdv, pv), (ne, fde, pe) = r
+        (na, fda, _), (nv, fdv, _), (ne, fde, _) = r
         fases = [rnd.uniform(0, 2 * math.pi) for _ in tonos]
-        if nv <= 0 and ne <= 0:
-            # Acceleration alone keeps no state: only the kept instants are computed.
-            vals = []
-            for j in range(na):
-                t = 2 * math.pi * j * fda / FS
-                a = sum(amp * escala * math.sin(f * t + ph) for (f, amp), ph in zip(tonos, fases))
-                vals.append(a + rnd.gauss(0.0, ruido))
-            self.guardar(3 * ch, pa, vals)
-            return
         shift, polo = c[0], c[1] / 8388608.0
         hv, hp, lp = biquad(c[2:7]), biquad(c[7:12]), biquad(c[12:17])
         decae = c[17] / 8388608.0
@@ -269,7 +255,7 @@ class Equipo:
         rot = [complex(math.cos(2 * math.pi * f / FS), math.sin(2 * math.pi * f / FS)) for f, _ in tonos]
         z = [amp * escala * complex(math.cos(ph), math.sin(ph)) for (_, amp), ph in zip(tonos, fases)]
         acc, vel, env = [], [], []
-        sat = [False, False]
+        sat = False
         yi = 0.0
         v1 = v2 = u1 = u2 = 0.0          # velocity high-pass: inputs, outputs
         h1 = h2 = g1 = g2 = 0.0          # envelope high-pass
@@ -286,7 +272,7 @@ class Equipo:
             if a > MAX24 or a < -MAX24 - 1:
                 a = max(-MAX24 - 1.0, min(float(MAX24), a))
                 if n >= 0:
-                    sat[0] = True
+                    sat = True
             if nv > 0:
                 yi = polo * yi + a
                 v = hv[0] * yi + hv[1] * v1 + hv[2] * v2 + hv[3] * u1 + hv[4] * u2
@@ -308,7 +294,7 @@ class Equipo:
         for k, (n, _, p), vals in ((0, r[0], acc), (1, r[1], vel), (2, r[2], env)):
             if n > 0:
                 self.guardar(3 * ch + k, p, vals)
-                if sat[0]:
+                if sat:
                     self.ovf |= 1 << (3 * ch + k)
 
 
@@ -348,7 +334,7 @@ def main():
     equipo = Equipo(aj)
     srv = socket.socket(socket.AF_INET, socket.SOCK_STREAM)
     srv.setsockopt(socket.SOL_SOCKET, socket.SO_REUSEADDR, 1)
-    srv.bind(("127.0.0.1", aj.i("puerto")))
+    srv.bind(("127.0.0.1", 0))
     srv.listen(1)
     puerto = srv.getsockname()[1]
     direccion = "%012X" % (int(aj["direccion"].replace(":", ""), 16) & 0xFFFFFFFFFFFF)

@@ -20,7 +20,6 @@
 #include <stdlib.h>
 #include <string.h>
 #include <sys/stat.h>
-#include <time.h>
 
 #define CLASS_OF_DEVICE 8024
 #define DEVICE_INFO_SIZE 560
@@ -124,17 +123,13 @@ int BluetoothFindDeviceClose(uintptr_t h) { return close_typed(h, H_DEVICEFIND);
 
 static void devfind_destroy(obj *o) { free(((devfind *)o)->dev); }
 
+/* Address, class of device and name; the rest (flags, times) stays zero. */
 static void fill_info(unsigned char *info, const device *d)
 {
-    time_t t = time(NULL);
-    struct tm tm;
-    gmtime_r(&t, &tm);
-    uint16_t seen[8] = { tm.tm_year + 1900, tm.tm_mon + 1, tm.tm_wday, tm.tm_mday, tm.tm_hour, tm.tm_min, tm.tm_sec, 0 };
     uint32_t cod = CLASS_OF_DEVICE;
     memset(info + 4, 0, DEVICE_INFO_SIZE - 4);
     memcpy(info + 8, &d->addr, 8);
     memcpy(info + 16, &cod, 4);
-    memcpy(info + 32, seen, sizeof seen);
     /* szName: UTF-16 from the UTF-8 name, at most 247 units and a zero */
     const unsigned char *s = (const unsigned char *)d->name;
     for (int i = 0; *s && i < 247; i++) {
@@ -161,6 +156,7 @@ uintptr_t BluetoothFindFirstDevice(const unsigned char *params, unsigned char *i
 {
     uint32_t size, isize;
     uint64_t radio = 0;
+    obj *r;
     const char *dir = radio_dir();
     if (!params || !info || !dir)
         return 0;
@@ -172,15 +168,11 @@ uintptr_t BluetoothFindFirstDevice(const unsigned char *params, unsigned char *i
         memcpy(&radio, params + 32, 8);      /* x64 BLUETOOTH_DEVICE_SEARCH_PARAMS */
     else
         return 0;
-    if (isize != DEVICE_INFO_SIZE)
+    pthread_mutex_lock(&g_lock);
+    r = handle_get(radio, H_RADIO);
+    pthread_mutex_unlock(&g_lock);
+    if (isize != DEVICE_INFO_SIZE || !r)
         return 0;
-    if (radio) {
-        pthread_mutex_lock(&g_lock);
-        obj *r = handle_get(radio, H_RADIO);
-        pthread_mutex_unlock(&g_lock);
-        if (!r)
-            return 0;
-    }
     devfind *f = calloc(1, sizeof *f);
     f->o.destroy = devfind_destroy;
     DIR *d = opendir(dir);

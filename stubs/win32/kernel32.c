@@ -1,5 +1,5 @@
-/* Stand-in for the Windows kernel32.dll on Mono/Linux: the handle table, events, CloseHandle, Sleep,
-   GetTickCount, critical sections and the profile (.ini) file functions that the project calls. */
+/* Stand-in for the Windows kernel32.dll on Mono/Linux: the handle table, events, CloseHandle, critical
+   sections and the profile (.ini) file functions that the project calls. */
 #define _GNU_SOURCE
 #include "handles.h"
 #include <ctype.h>
@@ -18,18 +18,15 @@
 
 pthread_mutex_t g_lock = PTHREAD_MUTEX_INITIALIZER;
 pthread_cond_t g_cond;
-static pthread_once_t once = PTHREAD_ONCE_INIT;
 static obj *table[NHANDLES];
 
-static void init_cond(void)
+__attribute__((constructor)) static void init_cond(void)
 {
     pthread_condattr_t a;
     pthread_condattr_init(&a);
     pthread_condattr_setclock(&a, CLOCK_MONOTONIC);
     pthread_cond_init(&g_cond, &a);
 }
-
-__attribute__((constructor)) static void k32_init(void) { pthread_once(&once, init_cond); }
 
 int64_t now_ms(void)
 {
@@ -150,17 +147,8 @@ uint32_t WaitForSingleObject(uintptr_t h, uint32_t ms)
     return r;
 }
 
-void Sleep(uint32_t ms)
-{
-    struct timespec t = { ms / 1000, (long)(ms % 1000) * 1000000 };
-    while (nanosleep(&t, &t) && errno == EINTR)
-        ;
-}
-
-uint32_t GetTickCount(void) { return (uint32_t)now_ms(); }
-
 /* ---- critical sections: the caller's memory (24 bytes or more, maybe unaligned) holds only a
-   pointer to a recursive mutex kept here. ---- */
+   pointer to a recursive mutex kept here; the driver keeps its one for the life of the program. ---- */
 
 static pthread_mutex_t *cs_get(void *cs)
 {
@@ -181,16 +169,6 @@ void InitializeCriticalSection(void *cs)
 
 void EnterCriticalSection(void *cs) { pthread_mutex_lock(cs_get(cs)); }
 void LeaveCriticalSection(void *cs) { pthread_mutex_unlock(cs_get(cs)); }
-
-void DeleteCriticalSection(void *cs)
-{
-    pthread_mutex_t *m = cs_get(cs);
-    if (m) {
-        pthread_mutex_destroy(m);
-        free(m);
-    }
-    memset(cs, 0, sizeof m);
-}
 
 /* ---- profile files: sections and keys case-insensitive, values trimmed, '\' taken as '/' ---- */
 
@@ -344,13 +322,11 @@ uint32_t GetPrivateProfileStringA(const char *app, const char *key, const char *
     char line[4096], *val, *k, dflt[4096];
     uint32_t r = 0;
     int end, s;
-    if (!buf || size == 0)
-        return 0;
     snprintf(dflt, sizeof dflt, "%s", def ? def : "");
     trim(dflt);
     pthread_mutex_lock(&ini_lock);
     load(file, &L);
-    s = app ? find_section(&L, app, &end) : -1;
+    s = find_section(&L, app, &end);
     if (s < 0)
         r = copy_out(dflt, buf, size);
     else if (key) {
@@ -381,45 +357,26 @@ uint32_t GetPrivateProfileStringA(const char *app, const char *key, const char *
     return r;
 }
 
-/* Creates the file, section and key as needed and keeps the rest of the file. A NULL key deletes the
-   section, a NULL string deletes the key. */
+/* Creates the file, section and key as needed and keeps the rest of the file. */
 int WritePrivateProfileStringA(const char *app, const char *key, const char *str, const char *file)
 {
     lines L;
-    char line[4096], *val, *text = NULL;
-    int end, s, i, r = 1, changed = 1;
-    if (!app || !file)
-        return 1;
+    char line[4096], *val, *text;
+    int end, s, i, r;
+    if (asprintf(&text, "%s=%s", key, str) < 0)
+        return 0;
     pthread_mutex_lock(&ini_lock);
     load(file, &L);
     s = find_section(&L, app, &end);
-    if (str && key && asprintf(&text, "%s=%s", key, str) < 0)
-        text = NULL;
-    if (!key && s >= 0) {
-        for (i = s; i < end; i++)
-            free(L.l[i]);
-        memmove(L.l + s, L.l + end, (L.n - end) * sizeof *L.l);
-        L.n -= end - s;
-    } else if (!key)
-        changed = 0;
-    else if (s < 0 && text) {
+    if (s < 0) {
         L.l = realloc(L.l, (L.n + 2) * sizeof *L.l);
-        if (asprintf(&L.l[L.n], "[%s]", app) >= 0)
-            L.n++;
+        L.l[L.n] = malloc(strlen(app) + 3);
+        sprintf(L.l[L.n++], "[%s]", app);
         L.l[L.n++] = text;
-        text = NULL;
-    } else if (s < 0)
-        changed = 0;
-    else if ((i = find_key(&L, s, end, key, line, sizeof line, &val)) >= 0) {
+    } else if ((i = find_key(&L, s, end, key, line, sizeof line, &val)) >= 0) {
         free(L.l[i]);
-        if (text) {
-            L.l[i] = text;
-            text = NULL;
-        } else {
-            memmove(L.l + i, L.l + i + 1, (L.n - i - 1) * sizeof *L.l);
-            L.n--;
-        }
-    } else if (text) {
+        L.l[i] = text;
+    } else {
         /* after the section's last non-blank line */
         for (i = end; i > s + 1 && !*trim(strcpy(line, L.l[i - 1])); i--)
             ;
@@ -427,19 +384,15 @@ int WritePrivateProfileStringA(const char *app, const char *key, const char *str
         memmove(L.l + i + 1, L.l + i, (L.n - i) * sizeof *L.l);
         L.l[i] = text;
         L.n++;
-        text = NULL;
-    } else
-        changed = 0;
-    free(text);
-    if (changed)
-        r = save(file, &L);
+    }
+    r = save(file, &L);
     unload(&L);
     pthread_mutex_unlock(&ini_lock);
     return r;
 }
 
-/* The key's value read as a decimal integer (0x for hex), negative values included; the default
-   when the key or file is missing. */
+/* The key's value read as a decimal integer, negative values included; the default when the key or
+   file is missing. */
 uint32_t GetPrivateProfileIntA(const char *app, const char *key, int def, const char *file)
 {
     lines L;
@@ -447,15 +400,9 @@ uint32_t GetPrivateProfileIntA(const char *app, const char *key, int def, const 
     int end, s, r = def;
     pthread_mutex_lock(&ini_lock);
     load(file, &L);
-    s = app && key ? find_section(&L, app, &end) : -1;
-    if (s >= 0 && find_key(&L, s, end, key, line, sizeof line, &val) >= 0) {
-        int neg = *val == '-';
-        if (neg || *val == '+')
-            val++;
-        long v = (val[0] == '0' && (val[1] == 'x' || val[1] == 'X')) ? strtol(val + 2, NULL, 16)
-                                                                     : strtol(val, NULL, 10);
-        r = (int)(neg ? -v : v);
-    }
+    s = find_section(&L, app, &end);
+    if (s >= 0 && find_key(&L, s, end, key, line, sizeof line, &val) >= 0)
+        r = (int)strtol(val, NULL, 10);
     unload(&L);
     pthread_mutex_unlock(&ini_lock);
     return (uint32_t)r;

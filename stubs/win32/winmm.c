@@ -2,15 +2,16 @@
    buffer is not played, its playing time (length x loops at the format's byte rate) is kept, and when it
    has passed the callback gets MM_WOM_DONE from another thread, as winmm does; waveOutPause stops that.
    The header is ClsSonido's (Clases.vb) 32-byte WaveHeader of Integers, whose lpData is a cut pointer and
-   is never read. Accepts 16-bit mono PCM at any rate up to 192 kHz. */
+   is never read. Accepts 16-bit mono PCM at any rate up to 192 kHz, and one buffer at a time (ClsSonido
+   writes one). */
 #include "handles.h"
 #include <stdlib.h>
-#include <string.h>
 
 #define MMSYSERR_BADDEVICEID 2
 #define MMSYSERR_INVALHANDLE 5
 #define MMSYSERR_INVALPARAM 11
 #define WAVERR_BADFORMAT 32
+#define WAVERR_STILLPLAYING 33
 #define WAVERR_UNPREPARED 34
 #define WAVE_FORMAT_QUERY 0x1
 #define CALLBACK_TYPEMASK 0x70000
@@ -20,7 +21,6 @@
 #define WHDR_BEGINLOOP 0x4
 #define WHDR_ENDLOOP 0x8
 #define HDR_SIZE 32
-#define QUEUE 8
 
 typedef int (*waveproc)(int hwo, int msg, int inst, int p1, int p2);
 
@@ -28,9 +28,8 @@ typedef struct {
     obj o;
     uint32_t h, byte_rate;
     waveproc cb;
-    int inst, paused, count;
-    int64_t end[QUEUE];       /* when each queued buffer has finished playing */
-    int hdr[QUEUE];
+    int inst, paused, playing, hdr;
+    int64_t end;              /* when the written buffer has finished playing */
 } wave;
 
 typedef struct {
@@ -39,22 +38,20 @@ typedef struct {
     uint16_t align, bits;
 } format;
 
-/* Calls back MM_WOM_DONE for each buffer whose time has passed, until the device is closed. */
+/* Calls back MM_WOM_DONE when the buffer's time has passed, until the device is closed. */
 static void *player(void *p)
 {
     wave *w = p;
     pthread_mutex_lock(&g_lock);
     while (!w->o.closed) {
-        if (w->count && !w->paused && now_ms() >= w->end[0]) {
-            int hdr = w->hdr[0];
-            w->count--;
-            memmove(w->end, w->end + 1, w->count * sizeof *w->end);
-            memmove(w->hdr, w->hdr + 1, w->count * sizeof *w->hdr);
+        int due = w->playing && !w->paused;
+        if (due && now_ms() >= w->end) {
+            w->playing = 0;
             pthread_mutex_unlock(&g_lock);
-            w->cb((int)w->h, MM_WOM_DONE, w->inst, hdr, 0);
+            w->cb((int)w->h, MM_WOM_DONE, w->inst, w->hdr, 0);
             pthread_mutex_lock(&g_lock);
         } else
-            cond_wait_ms(w->count && !w->paused ? w->end[0] : -1);
+            cond_wait_ms(due ? w->end : -1);
     }
     obj_release(&w->o);
     pthread_mutex_unlock(&g_lock);
@@ -103,29 +100,21 @@ static wave *get(uintptr_t h)
     return w;      /* locked when found */
 }
 
-uint32_t waveOutPrepareHeader(uintptr_t h, int32_t *hdr, uint32_t size)
+/* Sets or clears WHDR_PREPARED in dwFlags [4]. */
+static uint32_t prepare(uintptr_t h, int32_t *hdr, uint32_t size, int on)
 {
     wave *w = get(h);
     if (!w)
         return MMSYSERR_INVALHANDLE;
     uint32_t r = !hdr || size != HDR_SIZE ? MMSYSERR_INVALPARAM : 0;
     if (!r)
-        hdr[4] |= WHDR_PREPARED;
+        hdr[4] = on ? hdr[4] | WHDR_PREPARED : hdr[4] & ~WHDR_PREPARED;
     pthread_mutex_unlock(&g_lock);
     return r;
 }
 
-uint32_t waveOutUnprepareHeader(uintptr_t h, int32_t *hdr, uint32_t size)
-{
-    wave *w = get(h);
-    if (!w)
-        return MMSYSERR_INVALHANDLE;
-    uint32_t r = !hdr || size != HDR_SIZE ? MMSYSERR_INVALPARAM : 0;
-    if (!r)
-        hdr[4] &= ~WHDR_PREPARED;
-    pthread_mutex_unlock(&g_lock);
-    return r;
-}
+uint32_t waveOutPrepareHeader(uintptr_t h, int32_t *hdr, uint32_t size) { return prepare(h, hdr, size, 1); }
+uint32_t waveOutUnprepareHeader(uintptr_t h, int32_t *hdr, uint32_t size) { return prepare(h, hdr, size, 0); }
 
 /* Fields used: dwBufferLength [1], dwFlags [4], dwLoops [5]. */
 uint32_t waveOutWrite(uintptr_t h, int32_t *hdr, uint32_t size)
@@ -134,16 +123,18 @@ uint32_t waveOutWrite(uintptr_t h, int32_t *hdr, uint32_t size)
     if (!w)
         return MMSYSERR_INVALHANDLE;
     uint32_t r = 0;
-    if (!hdr || size != HDR_SIZE || w->count == QUEUE)
+    if (!hdr || size != HDR_SIZE)
         r = MMSYSERR_INVALPARAM;
     else if (!(hdr[4] & WHDR_PREPARED))
         r = WAVERR_UNPREPARED;
+    else if (w->playing)
+        r = WAVERR_STILLPLAYING;
     else {
         int loop = (hdr[4] & (WHDR_BEGINLOOP | WHDR_ENDLOOP)) == (WHDR_BEGINLOOP | WHDR_ENDLOOP);
         int64_t loops = loop && hdr[5] > 1 ? hdr[5] : 1;
-        int64_t start = w->count ? w->end[w->count - 1] : now_ms();
-        w->end[w->count] = start + (int64_t)(uint32_t)hdr[1] * loops * 1000 / w->byte_rate;
-        w->hdr[w->count++] = (int)(intptr_t)hdr;
+        w->end = now_ms() + (int64_t)(uint32_t)hdr[1] * loops * 1000 / w->byte_rate;
+        w->hdr = (int)(intptr_t)hdr;
+        w->playing = 1;
         pthread_cond_broadcast(&g_cond);
     }
     pthread_mutex_unlock(&g_lock);
@@ -162,7 +153,7 @@ uint32_t waveOutPause(uintptr_t h)
 
 int CloseHandle(uintptr_t h);
 
-/* Drops what is still queued. */
+/* Drops a buffer still playing. */
 uint32_t waveOutClose(uintptr_t h)
 {
     wave *w = get(h);

@@ -10,12 +10,7 @@
 #include <errno.h>
 #include <fcntl.h>
 #include <netinet/in.h>
-#include <netinet/tcp.h>
-#include <stdint.h>
-#include <stdio.h>
-#include <stdlib.h>
 #include <string.h>
-#include <sys/ioctl.h>
 #include <sys/select.h>
 #include <sys/socket.h>
 #include <unistd.h>
@@ -24,37 +19,22 @@
 #define INVALID_SOCKET 0xFFFFFFFFu
 #define SOCKET_ERROR (-1)
 #define WSOL_SOCKET 0xFFFF
-#define WSO_KEEPALIVE 0x0008
-#define WSO_SNDBUF 0x1001
-#define WSO_RCVBUF 0x1002
 #define WSO_SNDTIMEO 0x1005
 #define WSO_RCVTIMEO 0x1006
-#define WSOL_RFCOMM 0x03
 #define WFIONBIO ((int)0x8004667E)
-#define WFIONREAD ((int)0x4004667F)
-#define WSAEINTR 10004
-#define WSAEBADF 10009
 #define WSAEFAULT 10014
 #define WSAEINVAL 10022
 #define WSAEWOULDBLOCK 10035
-#define WSAEALREADY 10037
 #define WSAENOTSOCK 10038
 #define WSAENOPROTOOPT 10042
 #define WSAEAFNOSUPPORT 10047
 #define WSAENETDOWN 10050
 #define WSAENETUNREACH 10051
-#define WSAECONNABORTED 10053
 #define WSAECONNRESET 10054
-#define WSAENOBUFS 10055
-#define WSAEISCONN 10056
-#define WSAENOTCONN 10057
 #define WSAETIMEDOUT 10060
 #define WSAECONNREFUSED 10061
-#define WSAEHOSTUNREACH 10065
-
 
 static __thread int last_error;
-static unsigned char is_socket[65536];   /* fds created by socket(): only those are closed or used */
 
 static int fail(int wsa)
 {
@@ -66,35 +46,13 @@ static int fail_errno(void)
 {
     switch (errno) {
     case EAGAIN: case EINPROGRESS: return fail(WSAEWOULDBLOCK);
-    case EALREADY: return fail(WSAEALREADY);
-    case EINTR: return fail(WSAEINTR);
-    case EBADF: case ENOTSOCK: return fail(WSAENOTSOCK);
-    case EFAULT: return fail(WSAEFAULT);
-    case ENOPROTOOPT: return fail(WSAENOPROTOOPT);
     case ENETUNREACH: return fail(WSAENETUNREACH);
-    case EHOSTUNREACH: return fail(WSAEHOSTUNREACH);
     case ECONNREFUSED: return fail(WSAECONNREFUSED);
-    case ECONNRESET: return fail(WSAECONNRESET);
-    case EPIPE: case ECONNABORTED: return fail(WSAECONNABORTED);
-    case ENOTCONN: return fail(WSAENOTCONN);
-    case EISCONN: return fail(WSAEISCONN);
+    case ECONNRESET: case EPIPE: return fail(WSAECONNRESET);
     case ETIMEDOUT: return fail(WSAETIMEDOUT);
-    case ENOBUFS: case ENOMEM: case EMFILE: return fail(WSAENOBUFS);
+    case EBADF: case ENOTSOCK: return fail(WSAENOTSOCK);
     default: return fail(WSAEINVAL);
     }
-}
-
-/* A blocking socket that gives up after SO_RCVTIMEO/SO_SNDTIMEO fails with WSAETIMEDOUT on Windows. */
-static int fail_io(int fd)
-{
-    if (errno == EAGAIN && !(fcntl(fd, F_GETFL) & O_NONBLOCK))
-        return fail(WSAETIMEDOUT);
-    return fail_errno();
-}
-
-static int sock(uint32_t s)
-{
-    return s < sizeof is_socket && is_socket[s] ? (int)s : -1;
 }
 
 int WSAGetLastError(void) { return last_error; }
@@ -113,78 +71,52 @@ int WSAStartup(uint16_t version, unsigned char *data)
     return 0;
 }
 
+/* Only RFCOMM stream sockets (AF_BTH, SOCK_STREAM), made TCP sockets. */
 uint32_t ws_socket(int af, int type, int protocol)
 {
     (void)protocol;
-    if (af != AF_BTH && af != AF_INET)
+    if (af != AF_BTH || type != 1)
         return fail(WSAEAFNOSUPPORT), INVALID_SOCKET;
-    int fd = socket(AF_INET, type == 1 ? SOCK_STREAM : type == 2 ? SOCK_DGRAM : type, 0);
-    if (fd < 0)
-        return fail_errno(), INVALID_SOCKET;
-    if (fd >= (int)sizeof is_socket) {
-        close(fd);
-        return fail(WSAENOBUFS), INVALID_SOCKET;
-    }
-    is_socket[fd] = 1;
-    return (uint32_t)fd;
+    int fd = socket(AF_INET, SOCK_STREAM, 0);
+    return fd < 0 ? (fail_errno(), INVALID_SOCKET) : (uint32_t)fd;
 }
 
 int closesocket(uint32_t s)
 {
-    int fd = sock(s);
-    if (fd < 0)
-        return fail(WSAENOTSOCK);
-    is_socket[fd] = 0;
-    return close(fd) ? fail_errno() : 0;
+    return close((int)s) ? fail_errno() : 0;
 }
 
-/* SOCKADDR_BTH: family, then the 64-bit btAddr, at offset 2 in the packed 30-byte layout of ws2bth.h or
-   at offset 8 when the caller laid it out without packing (40 bytes). */
+/* SOCKADDR_BTH, packed as in ws2bth.h (30 bytes): family, then the 64-bit btAddr at offset 2. */
 int ws_connect(uint32_t s, const unsigned char *name, int namelen)
 {
-    int fd = sock(s);
-    struct sockaddr_in in = { .sin_family = AF_INET };
     uint16_t family;
-    if (fd < 0)
-        return fail(WSAENOTSOCK);
-    if (!name || namelen < 16)
+    uint64_t addr;
+    if (!name || namelen < 30)
         return fail(WSAEFAULT);
     memcpy(&family, name, 2);
-    if (family == AF_BTH) {
-        uint64_t addr;
-        if (namelen < 30)
-            return fail(WSAEFAULT);
-        memcpy(&addr, name + (namelen >= 40 ? 8 : 2), 8);
-        int port = bth_port(addr & 0xFFFFFFFFFFFFull);
-        if (port == -2)
-            return fail(WSAENETDOWN);       /* no radio */
-        if (port < 0)
-            return fail(WSAETIMEDOUT);      /* nobody with that address in range */
-        in.sin_port = htons(port);
-        in.sin_addr.s_addr = htonl(INADDR_LOOPBACK);
-    } else if (family == AF_INET)
-        memcpy(&in, name, sizeof in);
-    else
+    if (family != AF_BTH)
         return fail(WSAEAFNOSUPPORT);
-    return connect(fd, (struct sockaddr *)&in, sizeof in) ? fail_errno() : 0;
+    memcpy(&addr, name + 2, 8);
+    int port = bth_port(addr & 0xFFFFFFFFFFFFull);
+    if (port == -2)
+        return fail(WSAENETDOWN);       /* no radio */
+    if (port < 0)
+        return fail(WSAETIMEDOUT);      /* nobody with that address in range */
+    struct sockaddr_in in = { .sin_family = AF_INET, .sin_port = htons(port),
+                              .sin_addr.s_addr = htonl(INADDR_LOOPBACK) };
+    return connect((int)s, (struct sockaddr *)&in, sizeof in) ? fail_errno() : 0;
 }
 
 int ws_send(uint32_t s, const char *buf, int len, int flags)
 {
-    int fd = sock(s);
-    if (fd < 0)
-        return fail(WSAENOTSOCK);
-    ssize_t n = send(fd, buf, len, (flags & 3) | MSG_NOSIGNAL);
-    return n < 0 ? fail_io(fd) : (int)n;
+    ssize_t n = send((int)s, buf, len, (flags & 3) | MSG_NOSIGNAL);
+    return n < 0 ? fail_errno() : (int)n;
 }
 
 int ws_recv(uint32_t s, char *buf, int len, int flags)
 {
-    int fd = sock(s);
-    if (fd < 0)
-        return fail(WSAENOTSOCK);
-    ssize_t n = recv(fd, buf, len, flags & 3);
-    return n < 0 ? fail_io(fd) : (int)n;
+    ssize_t n = recv((int)s, buf, len, flags & 3);
+    return n < 0 ? fail_errno() : (int)n;
 }
 
 /* Windows fd_set (x64): a 4-byte count, then 64 eight-byte SOCKETs from offset 8. */
@@ -194,7 +126,7 @@ static int to_linux(wfd_set *w, fd_set *l, int *max)
 {
     FD_ZERO(l);
     for (uint32_t i = 0; w && i < w->count && i < 64; i++) {
-        int fd = sock((uint32_t)w->fds[i]);
+        int fd = (int)w->fds[i];
         if (fd < 0 || fd >= FD_SETSIZE)
             return -1;
         FD_SET(fd, l);
@@ -251,51 +183,27 @@ int ws_select(int nfds, wfd_set *r, wfd_set *w, wfd_set *e, const int32_t *timeo
     return total;
 }
 
+/* SO_RCVTIMEO and SO_SNDTIMEO, which Windows gives in milliseconds in a DWORD. */
 int ws_setsockopt(uint32_t s, int level, int name, const char *val, int len)
 {
-    int fd = sock(s), v = 0;
-    if (fd < 0)
-        return fail(WSAENOTSOCK);
-    if (level == WSOL_RFCOMM)
-        return 0;       /* authentication, encryption, MTU: nothing to set on a TCP link */
+    uint32_t ms;
+    if (level != WSOL_SOCKET || (name != WSO_RCVTIMEO && name != WSO_SNDTIMEO))
+        return fail(WSAENOPROTOOPT);
     if (!val || len < 4)
         return fail(WSAEFAULT);
-    memcpy(&v, val, 4);
-    if (level == WSOL_SOCKET) {
-        if (name == WSO_RCVTIMEO || name == WSO_SNDTIMEO) {
-            /* Windows gives milliseconds in a DWORD */
-            struct timeval tv = { (uint32_t)v / 1000, ((uint32_t)v % 1000) * 1000 };
-            return setsockopt(fd, SOL_SOCKET, name == WSO_RCVTIMEO ? SO_RCVTIMEO : SO_SNDTIMEO, &tv, sizeof tv)
-                       ? fail_errno() : 0;
-        }
-        int ln = name == WSO_KEEPALIVE ? SO_KEEPALIVE : name == WSO_SNDBUF ? SO_SNDBUF
-               : name == WSO_RCVBUF ? SO_RCVBUF : name == 4 ? SO_REUSEADDR : -1;
-        if (ln < 0)
-            return fail(WSAENOPROTOOPT);
-        return setsockopt(fd, SOL_SOCKET, ln, &v, sizeof v) ? fail_errno() : 0;
-    }
-    if (level == IPPROTO_TCP && name == TCP_NODELAY)
-        return setsockopt(fd, IPPROTO_TCP, TCP_NODELAY, &v, sizeof v) ? fail_errno() : 0;
-    return fail(WSAENOPROTOOPT);
+    memcpy(&ms, val, 4);
+    struct timeval tv = { ms / 1000, (ms % 1000) * 1000 };
+    return setsockopt((int)s, SOL_SOCKET, name == WSO_RCVTIMEO ? SO_RCVTIMEO : SO_SNDTIMEO, &tv, sizeof tv)
+               ? fail_errno() : 0;
 }
 
+/* FIONBIO: non-blocking on or off. */
 int ioctlsocket(uint32_t s, int cmd, uint32_t *arg)
 {
-    int fd = sock(s);
-    if (fd < 0)
-        return fail(WSAENOTSOCK);
+    if (cmd != WFIONBIO)
+        return fail(WSAEINVAL);
     if (!arg)
         return fail(WSAEFAULT);
-    if (cmd == WFIONBIO) {
-        int fl = fcntl(fd, F_GETFL);
-        return fcntl(fd, F_SETFL, *arg ? fl | O_NONBLOCK : fl & ~O_NONBLOCK) ? fail_errno() : 0;
-    }
-    if (cmd == WFIONREAD) {
-        int n = 0;
-        if (ioctl(fd, FIONREAD, &n))
-            return fail_errno();
-        *arg = (uint32_t)n;
-        return 0;
-    }
-    return fail(WSAEINVAL);
+    int fl = fcntl((int)s, F_GETFL);
+    return fcntl((int)s, F_SETFL, *arg ? fl | O_NONBLOCK : fl & ~O_NONBLOCK) ? fail_errno() : 0;
 }

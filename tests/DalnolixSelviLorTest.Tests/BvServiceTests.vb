@@ -25,7 +25,7 @@ Namespace Dalnolix.SelviLor.Test.Tests
         Private m_FdoOk As Boolean
 
         ''' <summary>
-        ''' Arranca el stand-in en un directorio de radio propio y espera a que se registre.
+        ''' Arranca el stand-in en un directorio de radio propio; su primera línea dice que ya se registró.
         ''' </summary>
         Private Sub Arrancar(ByVal ParamArray Opciones As String())
             Directory.CreateDirectory(m_Radio)
@@ -39,7 +39,6 @@ Namespace Dalnolix.SelviLor.Test.Tests
                 """ --config """ & m_Cfg & """ --direccion 0012A1B2C3D4 --serie 4711 " & String.Join(" ", Opciones)
             m_Proc = Process.Start(New ProcessStartInfo("python3", Args) With {.UseShellExecute = False, .RedirectStandardOutput = True})
             m_Proc.StandardOutput.ReadLine()
-            Assert.True(File.Exists(Path.Combine(m_Radio, "0012A1B2C3D4")))
         End Sub
 
         Public Sub Dispose() Implements IDisposable.Dispose

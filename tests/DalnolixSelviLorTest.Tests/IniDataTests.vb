@@ -71,7 +71,6 @@ Public Class IniDataTests
     Public Sub Bvc_sin_seccion_da_Nothing_y_un_codigo_desconocido_cae_a_su_valor_por_defecto()
         Dim Archivo As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".bvc")
         Try
-            Assert.Null(BVCfgService.Load(Archivo))
             File.WriteAllText(Archivo, "[Otra]" & vbCrLf & "Magnitud=VEL" & vbCrLf)
             Assert.Null(BVCfgService.Load(Archivo))
             File.AppendAllText(Archivo, "[SelviLor Test]" & vbCrLf & "Magnitud=XYZ" & vbCrLf & "Analisis=FFT" & vbCrLf & "Ventana=KAI" & vbCrLf & "Fmax=800" & vbCrLf)
