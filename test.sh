@@ -4,12 +4,14 @@ set -eu
 cd "$(dirname "$0")"
 make -s -C stubs/win32
 dotnet build tests/DalnolixSelviLorTest.Tests -nologo -v q
-pantalla=:$((90 + RANDOM % 9))
-Xvfb "$pantalla" -screen 0 1280x1024x24 >/dev/null 2>&1 &
+n=90
+while [ -e /tmp/.X$n-lock ]; do n=$((n + 1)); done
+Xvfb ":$n" -screen 0 1280x1024x24 >/dev/null 2>&1 &
 xvfb=$!
-trap 'kill $xvfb' EXIT
+registro=$(mktemp)
+trap 'kill $xvfb; rm -f "$registro"' EXIT
 sleep 1
-DISPLAY=$pantalla MONO_IOMAP=all dotnet test tests/DalnolixSelviLorTest.Tests --no-build -nologo 2>&1 | tee /tmp/selvilor-test.log
+DISPLAY=":$n" MONO_IOMAP=all dotnet test tests/DalnolixSelviLorTest.Tests --no-build -nologo 2>&1 | tee "$registro"
 estado=${PIPESTATUS[0]}
-sed -n 's/.*Failed: *\([0-9]*\), Passed: *\([0-9]*\).*/\2 passed, \1 failed/p' /tmp/selvilor-test.log
+sed -n 's/.*Failed: *\([0-9]*\), Passed: *\([0-9]*\).*/\2 passed, \1 failed/p' "$registro"
 exit "$estado"
