@@ -261,9 +261,9 @@ Partial Public Class FormMain
                                         ByVal LeyendaY As String, ByVal UnidadY As String)
         DEsp.BeginUpdate()
         DEsp.Lineas = E
-        ' Resetting the counter here means a later averaging call starts a fresh mean and
-        ' never blends with a spectrum loaded by this overload.
-        m_NumProm = 0
+        ' The counter takes the stored count, so re-saving keeps it. A new measurement resets it
+        ' to zero before measuring, so it never blends with a spectrum loaded by this overload.
+        m_NumProm = Promedios
         ' Promedios is the count reported with the stored spectrum. This overload does no
         ' averaging of its own.
         If Promedios > 1 Then

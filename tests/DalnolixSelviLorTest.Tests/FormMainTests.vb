@@ -33,7 +33,7 @@ Public Class FormMainTests
             Muestras(i) = CSng(Math.Sin(2 * Math.PI * 100 * i / 2560))
         Next
         Dim A As New Analisis With {.Fecha = Now, .Magnitud = Enums.EMagnitud.Aceleracion, .Muestras = Muestras, .Fs = 2560,
-            .Lineas = New Single() {0, 0.1F, 1, 0.1F}, .Fmax = 1000, .Fw = 1.5F, .Promedios = 1}
+            .Lineas = New Single() {0, 0.1F, 1, 0.1F}, .Fmax = 1000, .Fw = 1.5F, .Promedios = 3}
         Assert.True(BVFileService.Write(Archivo, A, New FdoInfo, New EspInfo))
         Try
             Using F As New FormMain(New String() {Archivo})
@@ -42,6 +42,11 @@ Public Class FormMainTests
                 Assert.Contains(Path.GetFileNameWithoutExtension(Archivo), F.Text)
                 Assert.Equal(Muestras, Control(Of DiagramaDeFdo)(F, "DFdo").Muestras)
                 Assert.Equal(A.Lineas, Control(Of DiagramaDeEsp)(F, "DEsp").Lineas)
+                ' Archivo > Guardar writes the opened file back with its average count.
+                F.Menu.MenuItems(0).MenuItems(1).PerformClick()
+                Dim Leido As New Analisis
+                Assert.True(BVFileService.Read(Archivo, Leido, New FdoInfo, New EspInfo))
+                Assert.Equal(3, Leido.Promedios)
             End Using
         Finally
             File.Delete(Archivo)
