@@ -205,6 +205,17 @@ internal static unsafe partial class Module
         b[6] = (byte)(n >> 8);
     }
 
+    /// <summary>
+    /// Closes the link after a frame that failed part-way: its answer, or what is left of it, may
+    /// still come, and the next frame would take it as its own. Later transfers fail at once, and
+    /// the keep-alive reports the disconnect. Returns false.
+    /// </summary>
+    private static bool Cortar(RWM* rwm)
+    {
+        Module.RwmClose(rwm);
+        return false;
+    }
+
     /// <summary>Reads n bytes at a SelviLor address into ptr (one 'R' frame).</summary>
     public static bool bc(RWM* rwm, void* ptr, uint address, ushort n)
     {
@@ -214,17 +225,17 @@ internal static unsafe partial class Module
             return false;
         }
         Module.Cabecera(b, (byte)'R', address, n);
-        if (!Module.SendAll(rwm, b, 7))
+        if (!Module.SendAll(rwm, b, 7) || Module.RecvAll(rwm, (sbyte*)b, 1) != 1)
         {
-            return false;
+            return Module.Cortar(rwm);
         }
-        if (Module.RecvAll(rwm, (sbyte*)b, 1) != 1 || b[0] != 0)
+        if (b[0] != 0)
         {
             return false;
         }
         if (n > 0 && Module.RecvAll(rwm, (sbyte*)b, n) != n)
         {
-            return false;
+            return Module.Cortar(rwm);
         }
         Buffer.MemoryCopy(b, ptr, n, n);
         return true;
@@ -240,10 +251,10 @@ internal static unsafe partial class Module
         }
         Module.Cabecera(b, (byte)'W', address, n);
         Buffer.MemoryCopy(ptr, b + 7, n, n);
-        if (!Module.SendAll(rwm, b, 7 + n))
+        if (!Module.SendAll(rwm, b, 7 + n) || Module.RecvAll(rwm, (sbyte*)b, 1) != 1)
         {
-            return false;
+            return Module.Cortar(rwm);
         }
-        return Module.RecvAll(rwm, (sbyte*)b, 1) == 1 && b[0] == 0;
+        return b[0] == 0;
     }
 }

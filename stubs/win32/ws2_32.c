@@ -107,15 +107,21 @@ int ws_connect(uint32_t s, const unsigned char *name, int namelen)
     return connect((int)s, (struct sockaddr *)&in, sizeof in) ? fail_errno() : 0;
 }
 
+/* Winsock's blocking calls are not cut short by signals; Mono's garbage collector signals every thread,
+   and Linux never restarts a socket call that has a timeout, so send, recv and select go on after EINTR. */
 int ws_send(uint32_t s, const char *buf, int len, int flags)
 {
-    ssize_t n = send((int)s, buf, len, (flags & 3) | MSG_NOSIGNAL);
+    ssize_t n;
+    while ((n = send((int)s, buf, len, (flags & 3) | MSG_NOSIGNAL)) < 0 && errno == EINTR)
+        ;
     return n < 0 ? fail_errno() : (int)n;
 }
 
 int ws_recv(uint32_t s, char *buf, int len, int flags)
 {
-    ssize_t n = recv((int)s, buf, len, flags & 3);
+    ssize_t n;
+    while ((n = recv((int)s, buf, len, flags & 3)) < 0 && errno == EINTR)
+        ;
     return n < 0 ? fail_errno() : (int)n;
 }
 
@@ -159,7 +165,10 @@ int ws_select(int nfds, wfd_set *r, wfd_set *w, wfd_set *e, const int32_t *timeo
         ptv = &tv;
     }
     fd_set le_in = le;
-    if (select(max + 1, &lr, &lw, &le, ptv) < 0)
+    int ready;
+    while ((ready = select(max + 1, &lr, &lw, &le, ptv)) < 0 && errno == EINTR)
+        ;
+    if (ready < 0)
         return fail_errno();
     /* connect failures: writable on Linux, excepted on Windows */
     for (int fd = 0; fd <= max; fd++)

@@ -23,6 +23,7 @@ Namespace Dalnolix.SelviLor.Test.Tests
         Private ReadOnly m_Evento As New AutoResetEvent(False)
         Private m_Causa As ECausaDes = CType(-1, ECausaDes)
         Private m_FdoOk As Boolean
+        Private m_TensionMal As Boolean
 
         ''' <summary>
         ''' Arranca el stand-in en un directorio de radio propio; su primera línea dice que ya se registró.
@@ -54,6 +55,10 @@ Namespace Dalnolix.SelviLor.Test.Tests
         Private Sub BVSer_OnDisconnected(ByVal Causa As ECausaDes) Handles BVSer.OnDisconnected
             m_Causa = Causa
             m_Evento.Set()
+        End Sub
+
+        Private Sub BVSer_OnBateryStatus(ByVal Carga As Integer, ByVal Tension As Integer) Handles BVSer.OnBateryStatus
+            If Tension <> 7900 Then m_TensionMal = True
         End Sub
 
         Private Sub BVSer_OnFdoFinish(ByVal FdoOk As Boolean) Handles BVSer.OnFdoFinish
@@ -142,6 +147,37 @@ Namespace Dalnolix.SelviLor.Test.Tests
             Dim V2 As Single
             Pico(BVSer.VelMuestras1, 400, 3000, V2)
             Assert.InRange(V2, 0, V / 50)
+        End Sub
+
+        <Fact>
+        Public Sub Un_marco_que_falla_no_descompasa_el_enlace()
+            Arrancar()
+            Conectar()
+            ' Las señales con que el recolector de Mono detiene los hilos no cortan una lectura.
+            Dim Recolectando As Boolean = True
+            Dim Recolector As New Thread(Sub()
+                                             Do While Recolectando
+                                                 GC.Collect()
+                                                 Thread.Sleep(20)
+                                             Loop
+                                         End Sub) With {.IsBackground = True}
+            Recolector.Start()
+            For i As Integer = 1 To 8
+                Assert.True(Medir(0, 1024, Fs.Fs_24k))
+            Next
+            Recolectando = False
+
+            ' El SelviLor calla más que la espera de un marco y luego contesta tarde: el enlace se
+            ' corta, y la respuesta tardía no se lee como la del marco siguiente.
+            BVSer.AclLen1 = 65536
+            BVSer.AclFs1 = Fs.Fs_750
+            Assert.True(BVSer.FDOMedir())
+            Thread.Sleep(300)
+            Process.Start("kill", "-STOP " & m_Proc.Id).WaitForExit()
+            Thread.Sleep(2500)
+            Process.Start("kill", "-CONT " & m_Proc.Id).WaitForExit()
+            Assert.True(SpinWait.SpinUntil(Function() m_Causa = ECausaDes.EBVKeepAlive And Not m_FdoOk, 10000))
+            Assert.False(m_TensionMal)
         End Sub
 
         <Fact>
