@@ -13,7 +13,8 @@ Friend Class DecadaBox
     Private _DecimalSeparator As Char
     Private _Minimum As Decimal = 0.00000001D
     Private _Maximum As Decimal = 10000000D
-    Private _Value As Decimal
+    ' Starts at the minimum, not 0, whose logarithm the up and down buttons can't take.
+    Private _Value As Decimal = _Minimum
     Private m_Text As String
 
     Public Sub New()
@@ -298,26 +299,29 @@ Friend Class ClsSonido
     End Function
 
     ''' <summary>
-    ''' Order matters: stop the device, unprepare and close, then free the buffer it was reading. Id
-    ''' = 0 marks it closed.
+    ''' Order matters: reset the device, which returns the queued buffer (a paused one too), so that
+    ''' unprepare and close succeed, then free the buffer it was reading. Id = 0 marks it closed,
+    ''' before the reset, so the MM_WOM_DONE of the returned buffer is not taken for the end of a sound.
     ''' </summary>
     Private Shared Sub CerrarOnda()
         If Id = 0 Then Exit Sub
-        waveOutPause(Id)
-        waveOutUnprepareHeader(Id, hdr, Marshal.SizeOf(hdr))
-        waveOutClose(Id)
+        Dim hwo As Integer = Id
+        Id = 0
+        waveOutReset(hwo)
+        waveOutUnprepareHeader(hwo, hdr, Marshal.SizeOf(hdr))
+        waveOutClose(hwo)
         If Not p = IntPtr.Zero Then
             Marshal.FreeHGlobal(p)
             p = IntPtr.Zero
         End If
-        Id = 0
     End Sub
     Private Function waveOutProc(ByVal hwo As Integer, _
          ByVal uMsg As Integer, ByVal dwInstance As Integer, _
          ByVal dwParam1 As Integer, ByVal dwParam2 As Integer) As Integer
-        ' MM_WOM_DONE arrives once every loop of the buffer has played. It comes on a winmm
-        ' thread, so handlers must marshal to the UI.
-        If uMsg = MM_WOM_DONE Then
+        ' MM_WOM_DONE arrives once every loop of the buffer has played, or when CerrarOnda resets
+        ' a device that is no longer Id. It comes on a winmm thread, so handlers must marshal to
+        ' the UI.
+        If uMsg = MM_WOM_DONE And hwo = Id Then
             RaiseEvent On_SoundStop()
         End If
     End Function
@@ -341,8 +345,8 @@ Friend Class ClsSonido
                     Valor = Math.Abs(PValor)
                 End If
             Next
-            ' Scales the peak sample to 32767, the largest Short.
-            K = 32767.0F / Valor
+            ' Scales the peak sample to 32767, the largest Short. A silent record keeps K = 1.
+            If Valor > 0 Then K = 32767.0F / Valor
         End If
 
         ' Without AutoVolumen, K stays 1, so samples must already lie within -32768..32767 or

@@ -45,7 +45,9 @@ Public Class Dsp
 
         If Promedios > 1 Then
 
-            Dim Avanze As Integer = Math.Ceiling(M * (1 - OverLap))
+            ' Rounded down, so that the last block, which starts at (Promedios - 1) steps, still
+            ' ends inside X.
+            Dim Avanze As Integer = Math.Floor(M * (1 - OverLap))
 
             Dim Inicio As Integer = Avanze
 

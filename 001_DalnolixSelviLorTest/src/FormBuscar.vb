@@ -226,10 +226,18 @@ Public Class FormBuscar
 
             End Try
         End If
-        PB_Progreso.Hide()
-        Cursor = Cursors.Default
-        LV_SelviLors.Cursor = Cursors.Default
-        B_Buscar.Enabled = True
+        ' The controls belong to the UI thread; Invoke throws if the form was closed during the
+        ' scan, and then there is nothing left to restore.
+        Try
+            Invoke(New MethodInvoker(Sub()
+                                         PB_Progreso.Hide()
+                                         Cursor = Cursors.Default
+                                         LV_SelviLors.Cursor = Cursors.Default
+                                         B_Buscar.Enabled = True
+                                     End Sub))
+        Catch ex As Exception
+
+        End Try
     End Sub
 
     ''' <summary>

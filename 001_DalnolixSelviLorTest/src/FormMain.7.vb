@@ -451,7 +451,7 @@ Partial Public Class FormMain
             Case BVCfgService.MedCfg.EMag.Envolvente
                 Me.CB_Variable.SelectedIndex = 2
             Case Else
-                Me.CB_Anl.SelectedIndex = 0
+                Me.CB_Variable.SelectedIndex = 0
         End Select
 
         Select Case Cfg.Analisis

@@ -114,8 +114,10 @@ Partial Public Class FormMain
             G.Transform = New Drawing2D.Matrix(1, 0, 0, 1, 0, 0)
 
             Dim Reg As New Region(m_R)
-            ' Clips to m_R so that long text does not draw into the neighbouring regions.
+            ' Clips to m_R so that long text does not draw into the neighbouring regions. G.Clip
+            ' keeps a copy, so the region is released at once.
             G.Clip = Reg
+            Reg.Dispose()
             ' Drops the 5 units that GetSize added, so the content sits above the bottom rule.
             Dim Height As Integer = CInt(m_R.Height - 5)
             Dim Width As Integer = CInt(m_R.Width)
@@ -201,7 +203,9 @@ Partial Public Class FormMain
             End If
 
             ' The 3-unit rule along the bottom edge separates the header from the body.
-            G.DrawLine(New Pen(Color.Black, 3), m_R.Left, m_R.Bottom, m_R.Right, m_R.Bottom)
+            Using P As New Pen(Color.Black, 3)
+                G.DrawLine(P, m_R.Left, m_R.Bottom, m_R.Right, m_R.Bottom)
+            End Using
 
         End Sub
 
@@ -271,6 +275,7 @@ Partial Public Class FormMain
 
             Dim Reg As New Region(_R)
             G.Clip = Reg
+            Reg.Dispose()
             Dim MaxWidth As Single = _R.Width * _Margen
             Dim LineLength As Single = _R.Width - MaxWidth
             ' Same formulas as GetSize, applied to the rectangle actually assigned.
@@ -393,6 +398,7 @@ Partial Public Class FormMain
             ' Clips to the assigned box, and the diagram draws itself into the same rectangle.
             Dim Reg As New Region(m_RegionDeImpresion)
             G.Clip = Reg
+            Reg.Dispose()
 
             m_DEsp.Imprimir(G, m_RegionDeImpresion)
         End Sub
@@ -452,6 +458,7 @@ Partial Public Class FormMain
 
             Dim Reg As New Region(m_RegionDeImpresion)
             G.Clip = Reg
+            Reg.Dispose()
 
             m_DFdo.Imprimir(G, m_RegionDeImpresion)
         End Sub

@@ -153,7 +153,8 @@ Public Class FormSelviLors
 	End Sub
 
 	Private Sub LV_SelviLors_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles LV_SelviLors.KeyPress
-		MsgBox(e.KeyChar)
+		' Only to the debugger's output: a message box would stop every keystroke in the list.
+		Debug.WriteLine(e.KeyChar)
 	End Sub
 
 #Region " Procedimientos privados "

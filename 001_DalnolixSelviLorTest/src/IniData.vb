@@ -169,8 +169,7 @@ Public Class IniData
     End Function
 
     ''' <summary>
-    ''' The colour is written as a signed decimal ARGB integer, which GetColorValue reads back
-    ''' with GetPrivateProfileInt.
+    ''' The colour is written as a signed decimal ARGB integer, which GetColorValue reads back.
     ''' </summary>
     Public Function SaveProp(ByVal Entrada As String, ByVal Valor As Color) As Int32
         Return WritePrivateProfileString(m_Seccion, Entrada, _
@@ -322,7 +321,9 @@ Public Class IniData
 
     Public Function GetColorValue(ByVal Clave As String, _
                 ByVal ValorPorDefecto As Color) As Color
-        Return Color.FromArgb(GetPrivateProfileInt(m_Seccion, Clave, ValorPorDefecto.ToArgb, m_FileName))
+        ' Read as text: GetPrivateProfileInt is documented to give 0 for a negative value, and
+        ' every opaque colour (alpha 255) is one.
+        Return Color.FromArgb(CInt(GetDoubleValue(Clave, ValorPorDefecto.ToArgb)))
     End Function
 
 #End Region

@@ -200,7 +200,7 @@ class Equipo:
         mag = struct.unpack("<2i15i1i3f1i", self.medcfg)[21]
         canales, slots = self.aj.i("canales"), self.aj.i("memoria")
         for k, (n, fd, ptr) in enumerate(reg):
-            if n > 0 and (k // 3 >= canales or not mag & MAG_BIT[k] or fd not in (1, 2, 4, 8, 16, 32, 64, 128)
+            if n > 0 and (k // 3 >= canales or not mag & MAG_BIT[k] or fd not in (1, 2, 4, 8, 16, 32, 64, 128, 256)
                           or ptr < 0 or ptr + n > slots):
                 return 3
         if not any(n > 0 for n, _, _ in reg):

@@ -1,9 +1,11 @@
 /* Stand-in for the Windows winmm.dll wave output on Mono/Linux. There is no sound device here: a written
    buffer is not played, its playing time (length x loops at the format's byte rate) is kept, and when it
    has passed the callback gets MM_WOM_DONE from another thread, as winmm does; waveOutPause stops that.
-   The header is ClsSonido's (Clases.vb) 32-byte WaveHeader of Integers, whose lpData is a cut pointer and
-   is never read. Accepts 16-bit mono PCM at any rate up to 192 kHz, and one buffer at a time (ClsSonido
-   writes one). */
+   As in winmm, a written buffer stays queued, paused too, until it has played or waveOutReset returns it
+   (its MM_WOM_DONE is called back from the other thread before waveOutReset returns); while it is
+   queued, waveOutUnprepareHeader and waveOutClose refuse. The header is ClsSonido's (Clases.vb) 32-byte
+   WaveHeader of Integers, whose lpData is a cut pointer and is never read. Accepts 16-bit mono PCM at any
+   rate up to 192 kHz, and one buffer at a time (ClsSonido writes one). */
 #include "handles.h"
 #include <stdlib.h>
 
@@ -28,7 +30,7 @@ typedef struct {
     obj o;
     uint32_t h, byte_rate;
     waveproc cb;
-    int inst, paused, playing, hdr;
+    int inst, paused, playing, returned, hdr;
     int64_t end;              /* when the written buffer has finished playing */
 } wave;
 
@@ -45,11 +47,13 @@ static void *player(void *p)
     pthread_mutex_lock(&g_lock);
     while (!w->o.closed) {
         int due = w->playing && !w->paused;
-        if (due && now_ms() >= w->end) {
+        if (w->returned || (due && now_ms() >= w->end)) {
             w->playing = 0;
             pthread_mutex_unlock(&g_lock);
             w->cb((int)w->h, MM_WOM_DONE, w->inst, w->hdr, 0);
             pthread_mutex_lock(&g_lock);
+            w->returned = 0;
+            pthread_cond_broadcast(&g_cond);
         } else
             cond_wait_ms(due ? w->end : -1);
     }
@@ -106,7 +110,7 @@ static uint32_t prepare(uintptr_t h, int32_t *hdr, uint32_t size, int on)
     wave *w = get(h);
     if (!w)
         return MMSYSERR_INVALHANDLE;
-    uint32_t r = !hdr || size != HDR_SIZE ? MMSYSERR_INVALPARAM : 0;
+    uint32_t r = !hdr || size != HDR_SIZE ? MMSYSERR_INVALPARAM : !on && w->playing ? WAVERR_STILLPLAYING : 0;
     if (!r)
         hdr[4] = on ? hdr[4] | WHDR_PREPARED : hdr[4] & ~WHDR_PREPARED;
     pthread_mutex_unlock(&g_lock);
@@ -151,15 +155,33 @@ uint32_t waveOutPause(uintptr_t h)
     return 0;
 }
 
+/* Stops playing and returns the queued buffer: the player calls back its MM_WOM_DONE, and this waits
+   for that. */
+uint32_t waveOutReset(uintptr_t h)
+{
+    wave *w = get(h);
+    if (!w)
+        return MMSYSERR_INVALHANDLE;
+    w->returned = w->playing && w->cb;
+    w->playing = w->paused = 0;
+    pthread_cond_broadcast(&g_cond);
+    while (w->returned)
+        cond_wait_ms(-1);
+    pthread_mutex_unlock(&g_lock);
+    return 0;
+}
+
 int CloseHandle(uintptr_t h);
 
-/* Drops a buffer still playing. */
 uint32_t waveOutClose(uintptr_t h)
 {
     wave *w = get(h);
     if (!w)
         return MMSYSERR_INVALHANDLE;
+    int queued = w->playing;
     pthread_mutex_unlock(&g_lock);
+    if (queued)
+        return WAVERR_STILLPLAYING;
     CloseHandle(h);
     return 0;
 }

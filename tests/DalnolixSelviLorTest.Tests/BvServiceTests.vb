@@ -113,10 +113,21 @@ Namespace Dalnolix.SelviLor.Test.Tests
             Assert.InRange(A, 1.1F, 1.5F)
             Assert.False(BVSer.AclOvf1)
 
-            ' Más de 80 g desborda la entrada.
+            ' La tasa más baja, 93,75 Hz (24 kHz / 256).
+            File.WriteAllText(m_Cfg, "tonos = 10:1" & vbLf)
+            Assert.True(Medir(0, Dsp.GetCantMuestras(100), Fs.Fs_93_75))
+            Assert.InRange(Pico(BVSer.AclMuestras1, 100, 93.75, A), 9, 11)
+
+            ' Más de 80 g desborda la entrada. Cinco promedios caben en las 10001 muestras.
             File.WriteAllText(m_Cfg, "tonos = 1000:100" & vbLf)
-            Assert.True(Medir(0, 1024, Fs.Fs_24k))
+            Assert.True(Medir(0, 10001, Fs.Fs_24k))
             Assert.True(BVSer.AclOvf1)
+            Dim FMax, Fw As Single
+            Assert.NotNull(Dsp.GetEspectro(BVSer.AclMuestras1, 24000, FMax, Fw, Dsp.EVentana.Hanning, 5))
+
+            ' Una muestra más de las que caben en la memoria libre no se mide.
+            BVSer.AclLen1 = BVSer.MaxMuestras + 1
+            Assert.False(BVSer.FDOMedir())
 
             ' FDOStop corta una captura larga (65536 muestras a 750 Hz, 87 s).
             BVSer.AclLen1 = 65536
@@ -188,6 +199,19 @@ Namespace Dalnolix.SelviLor.Test.Tests
                 Assert.True(F.Search())
                 Dim Item As ListViewItem = Assert.Single(DirectCast(F.Controls.Find("LV_SelviLors", True)(0), ListView).Items.Cast(Of ListViewItem))
                 Assert.Equal({"SelviLor", "00:12:A1:B2:C3:D4"}, {Item.Text, Item.SubItems(1).Text})
+                ' Buscar deja la ventana lista desde el hilo de la interfaz, como lo exige la
+                ' verificación de llamadas entre hilos (la del depurador).
+                Control.CheckForIllegalCrossThreadCalls = True
+                Try
+                    F.Buscar()
+                    Dim B_Buscar As Button = DirectCast(F.Controls.Find("B_Buscar", True)(0), Button)
+                    Assert.True(SpinWait.SpinUntil(Function()
+                                                       Application.DoEvents()
+                                                       Return B_Buscar.Enabled
+                                                   End Function, 10000))
+                Finally
+                    Control.CheckForIllegalCrossThreadCalls = False
+                End Try
                 ' Sin radio Bluetooth en esta PC.
                 Environment.SetEnvironmentVariable("SELVILOR_RADIO", Path.Combine(m_Radio, "no"))
                 Assert.False(F.Search())

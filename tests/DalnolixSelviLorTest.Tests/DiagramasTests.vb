@@ -1,4 +1,5 @@
 Imports System.Reflection
+Imports System.Threading
 Imports Controles.Espectro.Espectro
 
 Namespace Dalnolix.SelviLor.Test.Tests
@@ -151,6 +152,27 @@ Namespace Dalnolix.SelviLor.Test.Tests
             Assert.Equal(20, Celda(T, "Cursores", "1/Δt"), 3)
             Assert.Equal(10, Celda(T, "Cursor periódico", "Frecuencia"), 3)
             Assert.Equal(600, Celda(T, "Cursor periódico", "Cpm"), 3)
+        End Sub
+
+        ''' <summary>
+        ''' Escuchar: un registro en silencio suena (sin volumen que ajustar), y escuchar de nuevo tras
+        ''' detener sigue sonando.
+        ''' </summary>
+        <Fact>
+        Public Sub Fdo_Escuchar()
+            Dim D As FdoPrueba = Fdo()
+            Dim Handle As IntPtr = D.Handle
+            D.Muestras = New Single(999) {}
+            D.PlaySonido()
+            Assert.True(D.GenerandoSonido)
+            D.StopSonido()
+            Assert.False(D.GenerandoSonido)
+            D.PlaySonido()
+            Assert.False(SpinWait.SpinUntil(Function()
+                                                Application.DoEvents()
+                                                Return Not D.GenerandoSonido
+                                            End Function, 500))
+            D.StopSonido()
         End Sub
 
         <Fact>

@@ -50,6 +50,26 @@ Public Class IniDataTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Una tecla en la lista de FormSelviLors no abre un mensaje; un Timer cierra el que se abra.
+    ''' </summary>
+    <Fact>
+    Public Sub Una_tecla_en_la_lista_de_analizadores_no_abre_un_mensaje()
+        Using F As New FormSelviLors(), T As New Timer With {.Interval = 300}
+            F.Show()
+            Dim Mensajes As Integer = 0
+            AddHandler T.Tick, Sub()
+                                   For Each Otra As Form In Application.OpenForms.Cast(Of Form)().ToArray()
+                                       If Otra IsNot F Then Mensajes += 1 : Otra.Close()
+                                   Next
+                               End Sub
+            T.Start()
+            Dim Lista As ListView = FormMainTests.Control(Of ListView)(F, "LV_SelviLors")
+            GetType(Control).GetMethod("OnKeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Lista, New Object() {New KeyPressEventArgs("a"c)})
+            Assert.Equal(0, Mensajes)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub Configuracion_bvc_se_guarda_y_se_carga_con_BVCfgService()
         Dim Archivo As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & " medición.bvc")

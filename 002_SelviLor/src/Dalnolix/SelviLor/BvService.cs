@@ -667,9 +667,10 @@ namespace Dalnolix.SelviLor
 				this.m_FdoCfg->NumMuestrasEnvelope3 = this.m_EnvLen3;
 				this.m_FdoCfg->FdEnvInst3 = (int)this.GetFactorDec(this.m_EnvFs3);
 				num += (uint)this.m_EnvLen3;
-				// The capture starts only if the total length is above zero and the last slot used
-				// (num - 1) does not pass memorySize. Otherwise nothing is started.
-				if (num > (uint)this.m_BVmaster->numberOfTestsDone && num - 1u <= (uint)this.m_BVmaster->memorySize)
+				// The capture starts only if the total length is above zero and fits in the free
+				// slots (MaxMuestras): the last slot used, num - 1, lies below memorySize. Otherwise
+				// nothing is started.
+				if (num > (uint)this.m_BVmaster->numberOfTestsDone && num <= (uint)this.m_BVmaster->memorySize)
 				{
 					// Results from the previous capture are dropped first. While a capture runs,
 					// the sample properties return null rather than stale data.
@@ -807,8 +808,8 @@ namespace Dalnolix.SelviLor
 
 		/// <summary>
 		/// This maps a sample rate to its decimation factor from 24 kHz. For example, Fs_750 gives
-		/// 32, and 24000 / 32 = 750. Fs_93_75 and any value outside the enum fall through to 8, the
-		/// same as Fs_3k.
+		/// 32, and 24000 / 32 = 750. Fs_93_75 gives 256. Any value outside the enum falls through to
+		/// 8, the same as Fs_3k.
 		/// </summary>
 		private uint GetFactorDec(BvService.Fs value)
 		{
@@ -843,6 +844,10 @@ namespace Dalnolix.SelviLor
 			if (value == BvService.Fs.Fs_187_5)
 			{
 				return 128u;
+			}
+			if (value == BvService.Fs.Fs_93_75)
+			{
+				return 256u;
 			}
 			return 8u;
 		}
