@@ -4,7 +4,7 @@
 set -eu
 raiz="$(cd "$(dirname "$0")" && pwd)"
 make -s -C "$raiz/stubs/win32"
-dotnet build "$raiz/001_DalnolixSelviLorTest/src" -nologo -v q
+dotnet build "$raiz/src/DalnolixSelviLorTest" -nologo -v q
 export SELVILOR_RADIO="${SELVILOR_RADIO:-$raiz/stubs/radio}"
 mkdir -p "$SELVILOR_RADIO" "$HOME/Desktop"   # Mono's file dialogs fail without a Desktop folder
 # The printer stand-in (CUPS with its PDF printer), when installed and run as root.
@@ -12,4 +12,4 @@ if [ "$(id -u)" = 0 ] && command -v cupsd >/dev/null; then "$raiz/stubs/impresor
 python3 "$raiz/stubs/selvilor/selvilor.py" --nombre "${SELVILOR_NOMBRE:-SelviLor 1}" --direccion "${SELVILOR_DIRECCION:-0012A1B2C3D4}" &
 analizador=$!
 trap 'kill $analizador 2>/dev/null' EXIT
-MONO_IOMAP=all mono "$raiz/001_DalnolixSelviLorTest/src/bin/Debug/net48/DalnolixSelviLorTest.exe" "$@"
+MONO_IOMAP=all mono "$raiz/src/DalnolixSelviLorTest/bin/Debug/net48/DalnolixSelviLorTest.exe" "$@"
