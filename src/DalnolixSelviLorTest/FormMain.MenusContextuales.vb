@@ -6,12 +6,6 @@ Imports Dalnolix.Utiles
 Imports System.Drawing.Printing
 Imports System.IO.Path
 
-
-'----------------------------------------
-'----------------------------------------
-'Parte 3 de la clase principal
-'----------------------------------------
-'----------------------------------------
 Partial Public Class FormMain
     Inherits System.Windows.Forms.Form
 
