@@ -5,7 +5,7 @@ using System.Runtime.InteropServices;
 /// Link to the SelviLor: Bluetooth search, the RFCOMM connection and the frames that read and
 /// write its memory.
 ///
-/// Protocol between bc/bd and the SelviLor. Every frame fits the RWM's 2048-byte buffer; numbers
+/// Protocol between RwmReadFrame/RwmWriteFrame and the SelviLor. Every frame fits the RWM's 2048-byte buffer; numbers
 /// are little-endian except the samples.
 ///   request: command (1 byte, 'R' read or 'W' write), address (4 bytes), n (2 bytes), and for 'W'
 ///            the n data bytes (n at most 2041).
@@ -41,7 +41,7 @@ internal static unsafe partial class Module
     public const uint REG_FDOCFG = 0x01000400;
     public const uint REG_FDOEST = 0x01000500;
 
-    /// <summary>Results of ba (and MasterConnect).</summary>
+    /// <summary>Results of RwmConnect (and MasterConnect).</summary>
     public const int CX_OK = 0, CX_LOCAL = 1, CX_REMOTO = 2;
 
     private const int AF_BTH = 32, SOCK_STREAM = 1, BTHPROTO_RFCOMM = 3;
@@ -55,7 +55,7 @@ internal static unsafe partial class Module
     /// Searches every radio for SelviLors (class of device 8024) and fills up to max entries of pBt
     /// with name and address. Returns how many were found (0 also when there is no radio).
     /// </summary>
-    public static int az(RWM* rwm, tagBTIdent* pBt, int max)
+    public static int RwmFindDevices(RWM* rwm, tagBTIdent* pBt, int max)
     {
         int cant = 0;
         _BLUETOOTH_FIND_RADIO_PARAMS frp;
@@ -111,7 +111,7 @@ internal static unsafe partial class Module
     /// when this PC can't open a link (no Bluetooth) or CX_REMOTO when the SelviLor does not
     /// answer.
     /// </summary>
-    public static int ba(RWM* rwm, long BTAddr, uint TimeOut)
+    public static int RwmConnect(RWM* rwm, long BTAddr, uint TimeOut)
     {
         WSAData wsa;
         if (Module.WSAStartup(0x0202, &wsa) != 0)
@@ -217,7 +217,7 @@ internal static unsafe partial class Module
     }
 
     /// <summary>Reads n bytes at a SelviLor address into ptr (one 'R' frame).</summary>
-    public static bool bc(RWM* rwm, void* ptr, uint address, ushort n)
+    public static bool RwmReadFrame(RWM* rwm, void* ptr, uint address, ushort n)
     {
         byte* b = (byte*)rwm;
         if (n > 2047 || rwm->socket == -1)
@@ -242,7 +242,7 @@ internal static unsafe partial class Module
     }
 
     /// <summary>Writes n bytes from ptr at a SelviLor address (one 'W' frame).</summary>
-    public static bool bd(RWM* rwm, void* ptr, uint address, ushort n)
+    public static bool RwmWriteFrame(RWM* rwm, void* ptr, uint address, ushort n)
     {
         byte* b = (byte*)rwm;
         if (n > 2041 || rwm->socket == -1)

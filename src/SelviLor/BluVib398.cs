@@ -168,38 +168,33 @@ internal static unsafe partial class Module
     /// </summary>
     public static UMBV* InitUmbvRoot(UMBV* umbv)
     {
-        IntPtr intPtr = (IntPtr)GCHandle.Alloc(null);
-        *(int*)umbv = intPtr.ToInt32();
+        umbv->handle = ((IntPtr)GCHandle.Alloc(null)).ToInt32();
         return umbv;
     }
     public static void FreeUmbvRoot(UMBV* umbv)
     {
         // Frees the handle and then zeroes the slot so the stale handle value stays out of the
         // struct.
-        IntPtr value = new IntPtr(*(int*)umbv);
-        GCHandle gchandle = (GCHandle)value;
+        GCHandle gchandle = (GCHandle)new IntPtr(umbv->handle);
         gchandle.Free();
-        *(int*)umbv = 0;
+        umbv->handle = 0;
     }
-    public static g* InitServiceRoot(g* root)
+    public static ServiceRoot* InitServiceRoot(ServiceRoot* root)
     {
         // Same scheme as InitUmbvRoot: the first int of the struct holds a GCHandle whose Target
         // is set later by AssignServiceRoot.
-        IntPtr intPtr = (IntPtr)GCHandle.Alloc(null);
-        *(int*)root = intPtr.ToInt32();
+        root->handle = ((IntPtr)GCHandle.Alloc(null)).ToInt32();
         return root;
     }
-    public static void FreeServiceRoot(g* root)
+    public static void FreeServiceRoot(ServiceRoot* root)
     {
-        IntPtr value = new IntPtr(*(int*)root);
-        GCHandle gchandle = (GCHandle)value;
+        GCHandle gchandle = (GCHandle)new IntPtr(root->handle);
         gchandle.Free();
-        *(int*)root = 0;
+        root->handle = 0;
     }
-    public static g* AssignServiceRoot(g* root, BvService service)
+    public static ServiceRoot* AssignServiceRoot(ServiceRoot* root, BvService service)
     {
-        IntPtr value = new IntPtr(*(int*)root);
-        GCHandle gchandle = (GCHandle)value;
+        GCHandle gchandle = (GCHandle)new IntPtr(root->handle);
         gchandle.Target = service;
         return root;
     }
@@ -207,39 +202,35 @@ internal static unsafe partial class Module
     /// Copies the target from one root to another. Both roots keep their own handles, so each must
     /// still be freed separately.
     /// </summary>
-    public static g* AssignServiceRoot(g* root, g* source)
+    public static ServiceRoot* AssignServiceRoot(ServiceRoot* root, ServiceRoot* source)
     {
-        IntPtr value = new IntPtr(*(int*)source);
-        GCHandle gchandle = (GCHandle)value;
+        GCHandle gchandle = (GCHandle)new IntPtr(source->handle);
         BvService bvService = (BvService)gchandle.Target;
-        IntPtr value2 = new IntPtr(*(int*)root);
-        GCHandle gchandle2 = (GCHandle)value2;
+        GCHandle gchandle2 = (GCHandle)new IntPtr(root->handle);
         gchandle2.Target = bvService;
         return root;
     }
-    public static BvService ServiceRootTarget(g* root)
+    public static BvService ServiceRootTarget(ServiceRoot* root)
     {
-        IntPtr value = new IntPtr(*(int*)root);
-        GCHandle gchandle = (GCHandle)value;
+        GCHandle gchandle = (GCHandle)new IntPtr(root->handle);
         return (BvService)gchandle.Target;
     }
-    public static BvService ServiceRootValue(g* root)
+    public static BvService ServiceRootValue(ServiceRoot* root)
     {
-        IntPtr value = new IntPtr(*(int*)root);
-        GCHandle gchandle = (GCHandle)value;
+        GCHandle gchandle = (GCHandle)new IntPtr(root->handle);
         return (BvService)gchandle.Target;
     }
     public static int MasterFindDevices(BVMaster* master, tagBTIdent* pBt, int max)
     {
-        return Module.az((RWM*)((IntPtr)master + 88), pBt, max);
+        return Module.RwmFindDevices(&master->rwm, pBt, max);
     }
     public static int MasterConnect(BVMaster* master, long BTAddr, uint TimeOut)
     {
-        return Module.ba((RWM*)((IntPtr)master + 88), BTAddr, TimeOut);
+        return Module.RwmConnect(&master->rwm, BTAddr, TimeOut);
     }
     public static void MasterDisconnect(BVMaster* master)
     {
-        Module.RwmClose((RWM*)((IntPtr)master + 88));
+        Module.RwmClose(&master->rwm);
     }
     /// <summary>
     /// Reads Cantidad 24-bit samples for one axis (Eje) and one magnitude, starting at sample
@@ -248,58 +239,57 @@ internal static unsafe partial class Module
     /// </summary>
     public static bool MasterLeerMuestras(BVMaster* master, float* Muestras, ushort Eje, ushort Magnitud, ushort Desde, ushort Cantidad)
     {
-        float num = 0f;
-        // The first int of the master caps how many samples one call may request.
-        if (Cantidad > (uint)(*(int*)master))
+        float escala = 0f;
+        // maxMuestras caps how many samples one call may request.
+        if (Cantidad > master->maxMuestras)
         {
             return false;
         }
         // The device address is Desde plus a per-axis, per-magnitude base taken from a
         // 12-byte-stride table, with three magnitudes per axis.
-        uint num2 = (uint)(Desde + *(int*)((IntPtr)((void*)master) + (Eje * 3 + Magnitud) * 12 + 2248));
+        uint direccion = (uint)(Desde + *(&master->fdo.PtrAcelInst1 + (Eje * 3 + Magnitud) * 3));
         uint cantidad = (uint)Cantidad;
         // Each sample is 3 bytes on the wire, so the transfer length is Cantidad * 3. That length
         // is cast to ushort, so a large Cantidad wraps.
-        if (!Module.RwmRead((RWM*)((IntPtr)master + 88), (void*)(*(IntPtr*)((IntPtr)master + 2348)), num2, (ushort)(cantidad * 3u)))
+        if (!Module.RwmRead(&master->rwm, master->rxBuffer, direccion, (ushort)(cantidad * 3u)))
         {
             return false;
         }
-        int num3 = Eje;
-        if (num3 == 0)
+        if (Eje == 0)
         {
             // The per-axis scale is the product of two stored float factors.
-            num = *(float*)((IntPtr)master + 68) * *(float*)((IntPtr)master + 32);
+            escala = master->sensEnUso1 * master->calChn1;
         }
-        else if (num3 == 1)
+        else if (Eje == 1)
         {
-            num = *(float*)((IntPtr)master + 72) * *(float*)((IntPtr)master + 36);
+            escala = master->sensEnUso2 * master->calChn2;
         }
-        else if (num3 == 2)
+        else if (Eje == 2)
         {
-            num = *(float*)((IntPtr)master + 76) * *(float*)((IntPtr)master + 40);
+            escala = master->sensEnUso3 * master->calChn3;
         }
         if (Magnitud == 1)
         {
             // For magnitude 1 the scale is also divided by 2 raised to a stored shift, then
             // multiplied by a constant factor.
-            num = num / (float)(1 << *(int*)((IntPtr)master + 2168)) * 2.4464831f;
+            escala = escala / (1 << master->velShift) * 2.4464831f;
         }
         if (0u < Cantidad)
         {
             // Multiplies by the reciprocal once instead of dividing for every sample.
-            float num4 = 1f / num;
-            int num5 = 0;
+            float inversa = 1f / escala;
+            int desplazamiento = 0;
             float* ptr = Muestras;
-            uint num6 = cantidad;
+            uint restantes = cantidad;
             do
             {
-                *ptr = (float)Module.word2long((U24*)(*(IntPtr*)((IntPtr)master + 2348) + num5)) * num4;
+                *ptr = Module.word2long((U24*)(master->rxBuffer + desplazamiento)) * inversa;
                 // Steps 3 bytes in the raw buffer and one float in the output for each sample.
-                num5 += 3;
-                ptr += 4 / sizeof(float);
-                num6 -= 1u;
+                desplazamiento += 3;
+                ptr++;
+                restantes -= 1u;
             }
-            while (num6 > 0u);
+            while (restantes > 0u);
         }
         return true;
     }
@@ -313,49 +303,48 @@ internal static unsafe partial class Module
         // the tail of the method writes a pass-through (b0 = 1.0, the rest 0).
         if (!(Fc <= 0f) && !(Fc >= Fs * 0.4166666666666667) && Tipo != (sbyte)_tagFilterType.Off)
         {
-            double num = Fc * 6.283185307179586;
+            double wc = Fc * 2.0 * System.Math.PI;
             // Pre-warped analog frequency for the bilinear transform: K = wc / tan(pi*Fc/Fs), so
             // the digital cutoff lands exactly on Fc.
-            double num6 = num / System.Math.Tan(Fc * 3.141592653589793 / Fs);
-            double num9 = num * num;
-            double num10 = num6 * num6;
+            double K = wc / System.Math.Tan(Fc * System.Math.PI / Fs);
+            double wc2 = wc * wc;
+            double K2 = K * K;
             // The sqrt(2) term gives the Butterworth Q of 1/sqrt(2).
-            double num7 = num6 * num * 1.4142135623730951;
-            double num8;
-			num8= num7 + num10 + num9;
-            double num5;
-            double num4;
+            double sqrt2Kwc = K * wc * 1.4142135623730951;
+            double den = sqrt2Kwc + K2 + wc2;
+            double b0f;
+            double b1f;
             if (Tipo == (sbyte)_tagFilterType.High)
             {
                 // High-pass numerator is K^2/den * (1, -2, 1).
-                num5 = num10 / num8;
-                num4 = num5 * -2.0;
+                b0f = K2 / den;
+                b1f = b0f * -2.0;
             }
             else if (Tipo == (sbyte)_tagFilterType.Low)
             {
                 // Low-pass numerator is wc^2/den * (1, 2, 1).
-                num5 = num9 / num8;
-                num4 = num5 * 2.0;
+                b0f = wc2 / den;
+                b1f = b0f * 2.0;
             }
             else
             {
-                num5 = 0.0;
-                num4 = 0.0;
+                b0f = 0.0;
+                b1f = 0.0;
             }
             // Truncates toward zero rather than rounding, and b2 reuses b0.
-            int num13 = (int)(num5 * 4194304.0);
-            *Coef = num13;
-            *(Coef + 4 / sizeof(int)) = (int)(num4 * 4194304.0);
-            *(Coef + 8 / sizeof(int)) = num13;
-            *(Coef + 12 / sizeof(int)) = (int)((num9 - num10) / num8 * -2.0 * 4194304.0);
-            *(Coef + 16 / sizeof(int)) = (int)((num10 + num9 - num7) * (-1.0 / num8) * 4194304.0);
+            int b0 = (int)(b0f * 4194304.0);
+            Coef[0] = b0;
+            Coef[1] = (int)(b1f * 4194304.0);
+            Coef[2] = b0;
+            Coef[3] = (int)((wc2 - K2) / den * -2.0 * 4194304.0);
+            Coef[4] = (int)((K2 + wc2 - sqrt2Kwc) * (-1.0 / den) * 4194304.0);
             return;
         }
-        *Coef = 4194304;
-        *(Coef + 4 / sizeof(int)) = 0;
-        *(Coef + 8 / sizeof(int)) = 0;
-        *(Coef + 12 / sizeof(int)) = 0;
-        *(Coef + 16 / sizeof(int)) = 0;
+        Coef[0] = 4194304;
+        Coef[1] = 0;
+        Coef[2] = 0;
+        Coef[3] = 0;
+        Coef[4] = 0;
     }
 
 	/// <summary>
@@ -364,12 +353,12 @@ internal static unsafe partial class Module
 	/// </summary>
 	public static uint GetFactorDeAmort(float Ta, float Fs)
 	{
-		return (uint)(System.Math.Pow(2.718281828459045, -1000.0 / (Ta * Fs)) * 8388608.0);
+		return (uint)(System.Math.Pow(System.Math.E, -1000.0 / (Ta * Fs)) * 8388608.0);
 	}
 	public static uint GetFactorDeInt(float Fc, float Fs)
 	{
         // num = 4 - 2cos(w). The result is the smaller root of x^2 - num*x + 1 = 0, in Q23.
-        double num = 4.0 - System.Math.Cos(Fc * 6.283185307179586 / Fs) * 2.0;
+        double num = 4.0 - System.Math.Cos(Fc * 2.0 * System.Math.PI / Fs) * 2.0;
         // Example: Fc = Fs/4 gives num=4, x=(4-sqrt 12)/2 ≈ 0.268. Fc=0 gives num=2, x=1.0
         // (8388608).
         return (uint)((num - System.Math.Sqrt(num * num - 4.0)) * 0.5 * 8388608.0);
@@ -380,9 +369,9 @@ internal static unsafe partial class Module
     /// </summary>
     public static void RwmDestroy(RWM* rwm)
     {
-        Module.DeleteCriticalSection((_RTL_CRITICAL_SECTION*)((IntPtr)rwm + 2052));
-        Module.closesocket((uint)(*(int*)((IntPtr)rwm + 2048)));
-        *(int*)((IntPtr)rwm + 2048) = -1;
+        Module.DeleteCriticalSection((_RTL_CRITICAL_SECTION*)rwm->lockSlot);
+        Module.closesocket((uint)rwm->socket);
+        rwm->socket = -1;
     }
     /// <summary>
     /// Succeeds only if exactly n bytes arrived. Partial reads count as failure, and TimeOut is not
@@ -391,27 +380,27 @@ internal static unsafe partial class Module
     public static bool RwmReceive(RWM* rwm, void* ptr, ushort n, uint TimeOut)
     {
         bool result = false;
-        Module.EnterCriticalSection((_RTL_CRITICAL_SECTION*)((IntPtr)rwm + 2052));
+        Module.EnterCriticalSection((_RTL_CRITICAL_SECTION*)rwm->lockSlot);
         // The lock keeps a concurrent read or write from interleaving bytes with this receive.
-        if ((int)Module.RecvAll(rwm, (sbyte*)ptr, (int)n) == (int)n)
+        if (Module.RecvAll(rwm, (sbyte*)ptr, n) == n)
         {
             result = true;
         }
-        Module.LeaveCriticalSection((_RTL_CRITICAL_SECTION*)((IntPtr)rwm + 2052));
+        Module.LeaveCriticalSection((_RTL_CRITICAL_SECTION*)rwm->lockSlot);
         return result;
     }
     public static bool RwmRead(RWM* rwm, void* ptr, uint address, ushort n)
     {
-        Module.EnterCriticalSection((_RTL_CRITICAL_SECTION*)((IntPtr)rwm + 2052));
-        bool result = Module.bc(rwm, ptr, address, n);
-        Module.LeaveCriticalSection((_RTL_CRITICAL_SECTION*)((IntPtr)rwm + 2052));
+        Module.EnterCriticalSection((_RTL_CRITICAL_SECTION*)rwm->lockSlot);
+        bool result = Module.RwmReadFrame(rwm, ptr, address, n);
+        Module.LeaveCriticalSection((_RTL_CRITICAL_SECTION*)rwm->lockSlot);
         return result;
     }
     public static bool RwmWrite(RWM* rwm, void* ptr, uint address, ushort n)
     {
-        Module.EnterCriticalSection((_RTL_CRITICAL_SECTION*)((IntPtr)rwm + 2052));
-        bool result = Module.bd(rwm, ptr, address, n);
-        Module.LeaveCriticalSection((_RTL_CRITICAL_SECTION*)((IntPtr)rwm + 2052));
+        Module.EnterCriticalSection((_RTL_CRITICAL_SECTION*)rwm->lockSlot);
+        bool result = Module.RwmWriteFrame(rwm, ptr, address, n);
+        Module.LeaveCriticalSection((_RTL_CRITICAL_SECTION*)rwm->lockSlot);
         return result;
     }
     /// <summary>
@@ -421,19 +410,19 @@ internal static unsafe partial class Module
     public static bool RwmWrite(RWM* rwm, void* ptr1, uint addr1, ushort n1, void* ptr2, uint addr2, ushort n2)
     {
         bool result = false;
-        Module.EnterCriticalSection((_RTL_CRITICAL_SECTION*)((IntPtr)rwm + 2052));
-        if (Module.bd(rwm, ptr1, addr1, n1))
+        Module.EnterCriticalSection((_RTL_CRITICAL_SECTION*)rwm->lockSlot);
+        if (Module.RwmWriteFrame(rwm, ptr1, addr1, n1))
         {
-            result = Module.bd(rwm, ptr2, addr2, n2);
+            result = Module.RwmWriteFrame(rwm, ptr2, addr2, n2);
         }
-        Module.LeaveCriticalSection((_RTL_CRITICAL_SECTION*)((IntPtr)rwm + 2052));
+        Module.LeaveCriticalSection((_RTL_CRITICAL_SECTION*)rwm->lockSlot);
         return result;
     }
     public static void RwmClose(RWM* rwm)
     {
         // Sets the socket to -1 after closing so a later close or read sees it as gone.
-        Module.closesocket((uint)(*(int*)((IntPtr)rwm + 2048)));
-        *(int*)((IntPtr)rwm + 2048) = -1;
+        Module.closesocket((uint)rwm->socket);
+        rwm->socket = -1;
     }
     /// <summary>
     /// Loops recv until len bytes are in ptr. Returns len on success and -1 on error, on a closed
@@ -441,27 +430,25 @@ internal static unsafe partial class Module
     /// </summary>
     public static int RecvAll(RWM* rwm, sbyte* ptr, int len)
     {
-        int num = 0;
-        int num2 = 0;
+        int recibidos = 0;
+        int vueltas = 0;
         if (0 < len)
         {
-            // The socket handle sits at offset 2048 of the RWM.
-            RWM* ptr2 = (RWM*)((IntPtr)rwm + 2048);
             do
             {
-                int num3 = Module.recv((uint)(*(int*)ptr2), ptr + num, len - num, 0);
-                if (num3 <= 0)
+                int r = Module.recv((uint)rwm->socket, ptr + recibidos, len - recibidos, 0);
+                if (r <= 0)
                 {
                     return -1;
                 }
-                num = num3 + num;
-                if (num >= len)
+                recibidos = r + recibidos;
+                if (recibidos >= len)
                 {
-                    return num;
+                    return recibidos;
                 }
-                num2++;
+                vueltas++;
             }
-            while (num2 < len);
+            while (vueltas < len);
         }
         return -1;
     }
@@ -472,7 +459,7 @@ internal static unsafe partial class Module
   /// </summary>
   public static int word2long(U24* Src)
   {
-      int num = ((int)(*(byte*)Src) * 256 + (int)(*(byte*)((IntPtr)Src + 1))) * 256 + (int)(*(byte*)((IntPtr)Src + 2));
+      int num = (Src->b[0] * 256 + Src->b[1]) * 256 + Src->b[2];
       if (*(sbyte*)Src < 0)
       {
           // Sign-extends by setting bits 24 to 31 when the top bit of the first byte is set.

@@ -48,7 +48,7 @@ internal struct GFDOConfig
 }
 
 /// <summary>
-/// Read/write manager of one link: the 2048-byte frame buffer that bc and bd build and receive
+/// Read/write manager of one link: the 2048-byte frame buffer that RwmReadFrame and RwmWriteFrame build and receive
 /// their frames in, the socket and the lock that keeps one transfer whole. The lock slot holds only
 /// what InitializeCriticalSection keeps there (28 bytes). 2080 bytes.
 /// </summary>
@@ -115,7 +115,7 @@ internal struct UMBV
 /// <summary>
 /// Root of the BvService kept in native memory: a GCHandle as a 32-bit int (see InitServiceRoot).
 /// </summary>
-internal struct g
+internal struct ServiceRoot
 {
 	public int handle;
 }

@@ -1,7 +1,7 @@
 #!/usr/bin/env python3
 """Stand-in for the SelviLor vibration analyser (Python 3, standard library only).
 
-It answers the frame protocol that Module.bc/bd speak (written down in
+It answers the frame protocol that Module.RwmReadFrame/RwmWriteFrame speak (written down in
 src/SelviLor/BluVib398.Enlace.cs) on a loopback TCP port, and shows itself to the Bluetooth
 stand-in (stubs/win32/bthprops.c) by writing, in the radio directory ($SELVILOR_RADIO or --radio),
 a file named by its address (12 upper-case hex digits) holding "<tcp-port> <name>"; the file goes

@@ -27,7 +27,7 @@ namespace Dalnolix.SelviLor
 				p[i] = 0;
 			}
 			this.m_BVmaster->rwm.socket = -1;
-			Module.InitializeCriticalSection((_RTL_CRITICAL_SECTION*)((IntPtr)this.m_BVmaster + 88 + 2052));
+			Module.InitializeCriticalSection((_RTL_CRITICAL_SECTION*)this.m_BVmaster->rwm.lockSlot);
 			// One read of samples must fit one answer frame: a status byte and 3 bytes a sample.
 			this.m_BVmaster->maxMuestras = (2048 - 1) / 3;
 			this.m_BVmaster->rxBuffer = (byte*)Marshal.AllocHGlobal(this.m_BVmaster->maxMuestras * 3);
