@@ -593,14 +593,14 @@ namespace Dalnolix.SelviLor
 		private int m_EnvLen3;
 		private bool m_EnvOvf3;
 
-		public delegate void __Delegate_OnConnected();
-		public delegate void __Delegate_OnConnecting();
-		public delegate void __Delegate_OnDisconnected(BvService.ECausaDes Causa);
-		public delegate void __Delegate_OnBateryStatus(int Carga, int Tension);
-		public delegate void __Delegate_OnSensorStatus(float Pol1, float Pol2, float Pol3);
-		public delegate void __Delegate_OnFdoStatus(float PorcMedicion, float PorcTx);
-		public delegate void __Delegate_OnFdoFinish(bool FdoOk);
-		public delegate void __Delegate_OnBVFind(string Nombre, long Addr);
+		public delegate void OnConnectedEventHandler();
+		public delegate void OnConnectingEventHandler();
+		public delegate void OnDisconnectedEventHandler(BvService.ECausaDes Causa);
+		public delegate void OnBateryStatusEventHandler(int Carga, int Tension);
+		public delegate void OnSensorStatusEventHandler(float Pol1, float Pol2, float Pol3);
+		public delegate void OnFdoStatusEventHandler(float PorcMedicion, float PorcTx);
+		public delegate void OnFdoFinishEventHandler(bool FdoOk);
+		public delegate void OnBVFindEventHandler(string Nombre, long Addr);
 
 		public unsafe bool Connect(long Addr, int TimeOut)
 		{
@@ -623,77 +623,74 @@ namespace Dalnolix.SelviLor
 			{
 				return false;
 			}
-			unsafe
+			// Sample regions are laid out back to back in device memory, starting at the first
+			// free slot. The order is Acl1, Vel1, Env1, then Acl2, Vel2, Env2, then Acl3,
+			// Vel3, Env3. For example, with 100 tests done, AclLen1 = 1024 and VelLen1 = 512,
+			// Vel1 starts at 1124 and Env1 at 1636. Lengths and rates are read only here, so
+			// property changes take effect at the next call.
+			uint ptr = (uint)this.m_BVmaster->numberOfTestsDone;
+			this.m_FdoCfg->PtrAcelInst1 = (int)ptr;
+			this.m_FdoCfg->NumMuestrasAcel1 = this.m_AclLen1;
+			this.m_FdoCfg->FdAcelInst1 = (int)this.GetFactorDec(this.m_AclFs1);
+			ptr += (uint)this.m_AclLen1;
+			this.m_FdoCfg->PtrVelInst1 = (int)ptr;
+			this.m_FdoCfg->NumMuestrasVel1 = this.m_VelLen1;
+			this.m_FdoCfg->FdVelInst1 = (int)this.GetFactorDec(this.m_VelFs1);
+			ptr += (uint)this.m_VelLen1;
+			this.m_FdoCfg->PtrEnvelopeInst1 = (int)ptr;
+			this.m_FdoCfg->NumMuestrasEnvelope1 = this.m_EnvLen1;
+			this.m_FdoCfg->FdEnvInst1 = (int)this.GetFactorDec(this.m_EnvFs1);
+			ptr += (uint)this.m_EnvLen1;
+			this.m_FdoCfg->PtrAcelInst2 = (int)ptr;
+			this.m_FdoCfg->NumMuestrasAcel2 = this.m_AclLen2;
+			this.m_FdoCfg->FdAcelInst2 = (int)this.GetFactorDec(this.m_AclFs2);
+			ptr += (uint)this.m_AclLen2;
+			this.m_FdoCfg->PtrVelInst2 = (int)ptr;
+			this.m_FdoCfg->NumMuestrasVel2 = this.m_VelLen2;
+			this.m_FdoCfg->FdVelInst2 = (int)this.GetFactorDec(this.m_VelFs2);
+			ptr += (uint)this.m_VelLen2;
+			this.m_FdoCfg->PtrEnvelopeInst2 = (int)ptr;
+			this.m_FdoCfg->NumMuestrasEnvelope2 = this.m_EnvLen2;
+			this.m_FdoCfg->FdEnvInst2 = (int)this.GetFactorDec(this.m_EnvFs2);
+			ptr += (uint)this.m_EnvLen2;
+			this.m_FdoCfg->PtrAcelInst3 = (int)ptr;
+			this.m_FdoCfg->NumMuestrasAcel3 = this.m_AclLen3;
+			this.m_FdoCfg->FdAcelInst3 = (int)this.GetFactorDec(this.m_AclFs3);
+			ptr += (uint)this.m_AclLen3;
+			this.m_FdoCfg->PtrVelInst3 = (int)ptr;
+			this.m_FdoCfg->NumMuestrasVel3 = this.m_VelLen3;
+			this.m_FdoCfg->FdVelInst3 = (int)this.GetFactorDec(this.m_VelFs3);
+			ptr += (uint)this.m_VelLen3;
+			this.m_FdoCfg->PtrEnvelopeInst3 = (int)ptr;
+			this.m_FdoCfg->NumMuestrasEnvelope3 = this.m_EnvLen3;
+			this.m_FdoCfg->FdEnvInst3 = (int)this.GetFactorDec(this.m_EnvFs3);
+			ptr += (uint)this.m_EnvLen3;
+			// The capture starts only if the total length is above zero and fits in the free
+			// slots (MaxMuestras): the last slot used, ptr - 1, lies below memorySize. Otherwise
+			// nothing is started.
+			if (ptr > (uint)this.m_BVmaster->numberOfTestsDone && ptr <= (uint)this.m_BVmaster->memorySize)
 			{
-				// Sample regions are laid out back to back in device memory, starting at the first
-				// free slot. The order is Acl1, Vel1, Env1, then Acl2, Vel2, Env2, then Acl3,
-				// Vel3, Env3. For example, with 100 tests done, AclLen1 = 1024 and VelLen1 = 512,
-				// Vel1 starts at 1124 and Env1 at 1636. Lengths and rates are read only here, so
-				// property changes take effect at the next call.
-				uint num = (uint)this.m_BVmaster->numberOfTestsDone;
-				this.m_FdoCfg->PtrAcelInst1 = (int)num;
-				this.m_FdoCfg->NumMuestrasAcel1 = this.m_AclLen1;
-				this.m_FdoCfg->FdAcelInst1 = (int)this.GetFactorDec(this.m_AclFs1);
-				num += (uint)this.m_AclLen1;
-				this.m_FdoCfg->PtrVelInst1 = (int)num;
-				this.m_FdoCfg->NumMuestrasVel1 = this.m_VelLen1;
-				this.m_FdoCfg->FdVelInst1 = (int)this.GetFactorDec(this.m_VelFs1);
-				num += (uint)this.m_VelLen1;
-				this.m_FdoCfg->PtrEnvelopeInst1 = (int)num;
-				this.m_FdoCfg->NumMuestrasEnvelope1 = this.m_EnvLen1;
-				this.m_FdoCfg->FdEnvInst1 = (int)this.GetFactorDec(this.m_EnvFs1);
-				num += (uint)this.m_EnvLen1;
-				this.m_FdoCfg->PtrAcelInst2 = (int)num;
-				this.m_FdoCfg->NumMuestrasAcel2 = this.m_AclLen2;
-				this.m_FdoCfg->FdAcelInst2 = (int)this.GetFactorDec(this.m_AclFs2);
-				num += (uint)this.m_AclLen2;
-				this.m_FdoCfg->PtrVelInst2 = (int)num;
-				this.m_FdoCfg->NumMuestrasVel2 = this.m_VelLen2;
-				this.m_FdoCfg->FdVelInst2 = (int)this.GetFactorDec(this.m_VelFs2);
-				num += (uint)this.m_VelLen2;
-				this.m_FdoCfg->PtrEnvelopeInst2 = (int)num;
-				this.m_FdoCfg->NumMuestrasEnvelope2 = this.m_EnvLen2;
-				this.m_FdoCfg->FdEnvInst2 = (int)this.GetFactorDec(this.m_EnvFs2);
-				num += (uint)this.m_EnvLen2;
-				this.m_FdoCfg->PtrAcelInst3 = (int)num;
-				this.m_FdoCfg->NumMuestrasAcel3 = this.m_AclLen3;
-				this.m_FdoCfg->FdAcelInst3 = (int)this.GetFactorDec(this.m_AclFs3);
-				num += (uint)this.m_AclLen3;
-				this.m_FdoCfg->PtrVelInst3 = (int)num;
-				this.m_FdoCfg->NumMuestrasVel3 = this.m_VelLen3;
-				this.m_FdoCfg->FdVelInst3 = (int)this.GetFactorDec(this.m_VelFs3);
-				num += (uint)this.m_VelLen3;
-				this.m_FdoCfg->PtrEnvelopeInst3 = (int)num;
-				this.m_FdoCfg->NumMuestrasEnvelope3 = this.m_EnvLen3;
-				this.m_FdoCfg->FdEnvInst3 = (int)this.GetFactorDec(this.m_EnvFs3);
-				num += (uint)this.m_EnvLen3;
-				// The capture starts only if the total length is above zero and fits in the free
-				// slots (MaxMuestras): the last slot used, num - 1, lies below memorySize. Otherwise
-				// nothing is started.
-				if (num > (uint)this.m_BVmaster->numberOfTestsDone && num <= (uint)this.m_BVmaster->memorySize)
-				{
-					// Results from the previous capture are dropped first. While a capture runs,
-					// the sample properties return null rather than stale data.
-					this.m_AclMuestras1 = null;
-					this.m_VelMuestras1 = null;
-					this.m_EnvMuestras1 = null;
-					this.m_AclMuestras2 = null;
-					this.m_VelMuestras2 = null;
-					this.m_EnvMuestras2 = null;
-					this.m_AclMuestras3 = null;
-					this.m_VelMuestras3 = null;
-					this.m_EnvMuestras3 = null;
-					// The stop flag must be cleared before the worker is signalled. A stop
-					// requested for an earlier capture would otherwise carry over.
-					this.m_FdoStop = false;
-					Module.SetEvent(this.m_FdoStartEvent);
-					return true;
-				}
-				// The finish event is signalled again because no capture was started. A later call
-				// would otherwise be refused as busy.
-				Module.SetEvent(this.m_FdoFinishEvent);
-				return false;
+				// Results from the previous capture are dropped first. While a capture runs,
+				// the sample properties return null rather than stale data.
+				this.m_AclMuestras1 = null;
+				this.m_VelMuestras1 = null;
+				this.m_EnvMuestras1 = null;
+				this.m_AclMuestras2 = null;
+				this.m_VelMuestras2 = null;
+				this.m_EnvMuestras2 = null;
+				this.m_AclMuestras3 = null;
+				this.m_VelMuestras3 = null;
+				this.m_EnvMuestras3 = null;
+				// The stop flag must be cleared before the worker is signalled. A stop
+				// requested for an earlier capture would otherwise carry over.
+				this.m_FdoStop = false;
+				Module.SetEvent(this.m_FdoStartEvent);
+				return true;
 			}
+			// The finish event is signalled again because no capture was started. A later call
+			// would otherwise be refused as busy.
+			Module.SetEvent(this.m_FdoFinishEvent);
+			return false;
 		}
 
 		public void FDOStop()
@@ -709,7 +706,7 @@ namespace Dalnolix.SelviLor
 		{
 			get
 			{
-				return (int)this.m_BVmaster->bvNumber;
+				return this.m_BVmaster->bvNumber;
 			}
 		}
 
@@ -858,29 +855,29 @@ namespace Dalnolix.SelviLor
 		/// </summary>
 		private void SacarValorMedio(float[] Value)
 		{
-			float num = 0f;
+			float media = 0f;
 			if (Value != null)
 			{
-				int num2 = 0;
+				int i = 0;
 				if (0 < Value.Length)
 				{
 					do
 					{
-						num += Value[num2];
-						num2++;
+						media += Value[i];
+						i++;
 					}
-					while (num2 < Value.Length);
+					while (i < Value.Length);
 				}
-				num /= (float)Value.Length;
-				int num3 = 0;
+				media /= (float)Value.Length;
+				int j = 0;
 				if (0 < Value.Length)
 				{
 					do
 					{
-						Value[num3] -= num;
-						num3++;
+						Value[j] -= media;
+						j++;
 					}
-					while (num3 < Value.Length);
+					while (j < Value.Length);
 				}
 			}
 		}
@@ -893,54 +890,54 @@ namespace Dalnolix.SelviLor
 			GC.SuppressFinalize(this);
 		}
 
-		public event BvService.__Delegate_OnConnected OnConnected;
+		public event BvService.OnConnectedEventHandler OnConnected;
 		protected void raise_OnConnected()
 		{
 			if (OnConnected != null)
 				OnConnected();
 		}
-		public event BvService.__Delegate_OnConnecting OnConnecting;
+		public event BvService.OnConnectingEventHandler OnConnecting;
 		protected void raise_OnConnecting()
 		{
 			if (OnConnecting != null)
 				OnConnecting();
 		}
-		public event BvService.__Delegate_OnDisconnected OnDisconnected;
-		protected void raise_OnDisconnected(BvService.ECausaDes i1)
+		public event BvService.OnDisconnectedEventHandler OnDisconnected;
+		protected void raise_OnDisconnected(BvService.ECausaDes Causa)
 		{
 			if (OnDisconnected != null)
-				OnDisconnected(i1);
+				OnDisconnected(Causa);
 		}
 
-		public event BvService.__Delegate_OnBateryStatus OnBateryStatus;
-		protected void raise_OnBateryStatus(int i1, int i2)
+		public event BvService.OnBateryStatusEventHandler OnBateryStatus;
+		protected void raise_OnBateryStatus(int Carga, int Tension)
 		{
 			if (OnBateryStatus != null)
-				OnBateryStatus(i1, i2);
+				OnBateryStatus(Carga, Tension);
 		}
-		public event BvService.__Delegate_OnSensorStatus OnSensorStatus;
-		protected void raise_OnSensorStatus(float i1, float i2, float i3)
+		public event BvService.OnSensorStatusEventHandler OnSensorStatus;
+		protected void raise_OnSensorStatus(float Pol1, float Pol2, float Pol3)
 		{
 			if (OnSensorStatus != null)
-				OnSensorStatus(i1, i2, i3);
+				OnSensorStatus(Pol1, Pol2, Pol3);
 		}
-		public event BvService.__Delegate_OnFdoStatus OnFdoStatus;
-		protected void raise_OnFdoStatus(float i1, float i2)
+		public event BvService.OnFdoStatusEventHandler OnFdoStatus;
+		protected void raise_OnFdoStatus(float PorcMedicion, float PorcTx)
 		{
 			if (OnFdoStatus != null)
-				OnFdoStatus(i1, i2);
+				OnFdoStatus(PorcMedicion, PorcTx);
 		}
-		public event BvService.__Delegate_OnFdoFinish OnFdoFinish;
-		protected void raise_OnFdoFinish(bool i1)
+		public event BvService.OnFdoFinishEventHandler OnFdoFinish;
+		protected void raise_OnFdoFinish(bool FdoOk)
 		{
 			if (OnFdoFinish != null)
-				OnFdoFinish(i1);
+				OnFdoFinish(FdoOk);
 		}
-		public event BvService.__Delegate_OnBVFind OnBVFind;
-		protected void raise_OnBVFind(string i1, long i2)
+		public event BvService.OnBVFindEventHandler OnBVFind;
+		protected void raise_OnBVFind(string Nombre, long Addr)
 		{
 			if (OnBVFind != null)
-				OnBVFind(i1, i2);
+				OnBVFind(Nombre, Addr);
 		}
 	}
 }
