@@ -8,7 +8,7 @@ Namespace Dalnolix.SelviLor.Test.Tests
 
     ''' <summary>
     ''' BvService contra el stand-in del SelviLor (stubs/selvilor) a través de los stand-ins de
-    ''' Bluetooth y Winsock (issue 4). SELVILOR_RADIO es del proceso: las clases que lo cambian
+    ''' Bluetooth y Winsock. SELVILOR_RADIO es del proceso: las clases que lo cambian
     ''' comparten la colección "Radio Bluetooth" y no corren a la vez.
     ''' </summary>
     <Collection("Radio Bluetooth")>

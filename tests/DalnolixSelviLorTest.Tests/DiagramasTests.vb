@@ -5,7 +5,7 @@ Imports Controles.Espectro.Espectro
 Namespace Dalnolix.SelviLor.Test.Tests
 
     ''' <summary>
-    ''' Los diagramas de forma de onda y de espectro (issues 5 y 6), leídos por sus tablas de
+    ''' Los diagramas de forma de onda y de espectro, leídos por sus tablas de
     ''' referencia como las copia CopiarTablas.
     ''' </summary>
     Public Class DiagramasTests
