@@ -89,7 +89,7 @@ Friend Class DecadaBox
         'no es necesario usar esto
     End Sub
 
-    Private Sub EscalasBox_LostFocus(ByVal sender As Object, ByVal e As EventArgs) Handles Me.LostFocus
+    Private Sub DecadaBox_LostFocus(ByVal sender As Object, ByVal e As EventArgs) Handles Me.LostFocus
         ' Sends the typed text through the setter, so it is clamped and reformatted. Text that
         ' can't be parsed or is out of range falls back to the last stored value.
         Me.Value = Me.Value
