@@ -194,13 +194,11 @@ Friend Class NumericBox
         ' both leave m_Value unchanged. ValueChange is raised on every text change regardless.
         If ValidString(Me.Text) Then
             Try
-                Dim S As String
                 Dim D As Decimal
                 D = Convert.ToDecimal(Me.Text)
                 ' Rounds through the display format, so m_Value keeps only DecimalPlaces digits;
                 ' for example, 1.256 with two places becomes 1.26.
-                S = D.ToString(m_ParseDP)
-                D = Convert.ToDecimal(S)
+                D = Convert.ToDecimal(D.ToString(m_ParseDP))
                 ' Same range rules as the Value setter, but the text is left as typed. LostFocus
                 ' rewrites it.
                 If D >= m_Minimum And D <= m_Maximum Then
