@@ -403,7 +403,7 @@ Public Class BVCfgService
         ' A missing section gives Nothing, not a MedCfg full of defaults, so callers must check
         ' for Nothing. The defaults below apply only to single keys missing from an existing
         ' section.
-        If Not Ini.SeccionExits Then
+        If Not Ini.SeccionExists Then
             Return Nothing
         End If
         ' Unknown or misspelled codes do not throw. They fall back to the defaults in the

@@ -53,7 +53,7 @@ Public Class FormBuscar
 
         Private Const WM_SETCURSOR As Integer = &H20
 
-        Declare Function SetCursor Lib "user32" (ByVal ByValhCursor As IntPtr) As IntPtr
+        Declare Function SetCursor Lib "user32" (ByVal hCursor As IntPtr) As IntPtr
 
         ' Obviamente este if de vergas solo lo hacen debido a que al parecer un componente estraño
         ' setea el cursor del componente a una flecha mala y obliga a que sea cada "x" seg.

@@ -14,7 +14,7 @@ Partial Friend Class FormEtiquetas
 
     Private m_Etiquetas As New ColeccionDeEtiquetas
 
-    Private Sub FormApoyo_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub FormEtiquetas_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         FrecCtLoad()
     End Sub
 
@@ -110,7 +110,7 @@ Partial Friend Class FormEtiquetas
         MI_FC_Eliminar.Visible = LV_Etiquetas.SelectedIndices.Count = 1
     End Sub
 
-    Private Sub LV_FrecCt_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles LV_Etiquetas.SelectedIndexChanged
+    Private Sub LV_Etiquetas_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles LV_Etiquetas.SelectedIndexChanged
         TBB_Editar.Enabled = LV_Etiquetas.SelectedIndices.Count = 1
         TBB_Eliminar.Enabled = LV_Etiquetas.SelectedIndices.Count = 1
     End Sub
@@ -137,11 +137,11 @@ Partial Friend Class FormEtiquetas
         EtiquetaEditar()
     End Sub
 
-    Private Sub LV_FrecCt_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles LV_Etiquetas.DoubleClick
+    Private Sub LV_Etiquetas_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles LV_Etiquetas.DoubleClick
         EtiquetaEditar()
     End Sub
 
-    Private Sub LV_FrecCt_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles LV_Etiquetas.KeyPress
+    Private Sub LV_Etiquetas_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles LV_Etiquetas.KeyPress
         ' 13 is the Enter key.
         If Asc(e.KeyChar) = 13 Then
             EtiquetaEditar()

@@ -93,21 +93,21 @@ Public Class FormSelviLors
 	End Sub
 
 	Private Sub LV_SelviLors_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles LV_SelviLors.SelectedIndexChanged
-		Dim bDedo As Boolean = LV_SelviLors.SelectedItems.Count = 1
-		TBB_Propiedades.Enabled = bDedo
-		TBB_Eliminar.Enabled = bDedo
+		Dim bSeleccionado As Boolean = LV_SelviLors.SelectedItems.Count = 1
+		TBB_Propiedades.Enabled = bSeleccionado
+		TBB_Eliminar.Enabled = bSeleccionado
 	End Sub
 	''' <summary>
 	''' With no selection the menu offers creating actions; with one it offers actions on that item.
 	''' </summary>
 	Private Sub CM_SelviLor_Popup(ByVal sender As Object, ByVal e As System.EventArgs) Handles CM_SelviLor.Popup
-		Dim bDedo As Boolean = LV_SelviLors.SelectedItems.Count = 1
-		MI_Nuevo.Visible = Not bDedo
-		MI_Buscar.Visible = Not bDedo
-		MI_Propiedades.Visible = bDedo
-		MI_Predeterminar.Visible = bDedo
-		MI_Separador.Visible = bDedo
-		MI_Eliminar.Visible = bDedo
+		Dim bSeleccionado As Boolean = LV_SelviLors.SelectedItems.Count = 1
+		MI_Nuevo.Visible = Not bSeleccionado
+		MI_Buscar.Visible = Not bSeleccionado
+		MI_Propiedades.Visible = bSeleccionado
+		MI_Predeterminar.Visible = bSeleccionado
+		MI_Separador.Visible = bSeleccionado
+		MI_Eliminar.Visible = bSeleccionado
 	End Sub
 
 	Private Sub TB_SelviLor_ButtonClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolBarButtonClickEventArgs) Handles TB_SelviLor.ButtonClick

@@ -93,7 +93,7 @@ Public Class IniData
     ''' With a Nothing key the API returns the section's key names. When the section is missing
     ''' it returns the "-" default instead, which is what the comparison detects.
     ''' </summary>
-    Public Function SeccionExits() As Boolean
+    Public Function SeccionExists() As Boolean
         Dim Buffer As String = New String(" "c, 10)
         Dim ret As Int32
         ' Only ten characters are requested because all that matters is whether anything other

@@ -174,7 +174,7 @@ Public Class MacBox
     ''' <summary>
     ''' Every box, HB_Dir5 included, moves the caret to the start of HB_Dir5.
     ''' </summary>
-    Private Sub HB_Dir01234_GoHome() Handles HB_Dir0.GoHome, HB_Dir1.GoHome, HB_Dir2.GoHome, HB_Dir3.GoHome, HB_Dir4.GoHome, HB_Dir5.GoHome
+    Private Sub HB_Dir012345_GoHome() Handles HB_Dir0.GoHome, HB_Dir1.GoHome, HB_Dir2.GoHome, HB_Dir3.GoHome, HB_Dir4.GoHome, HB_Dir5.GoHome
         HB_Dir5.Focus()
         HB_Dir5.SelectionStart = 0
         HB_Dir5.SelectionLength = 0
