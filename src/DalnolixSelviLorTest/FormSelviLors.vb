@@ -230,8 +230,7 @@ Public Class FormSelviLors
 			' the first remaining item; an emptied list has no default.
 			If BVItem.Predeterminado Then
 				If LV_SelviLors.Items.Count > 0 Then
-					Dim BVI2 As BVItem = CType(LV_SelviLors.Items(0), BVItem)
-					BVI2.Predeterminado = True
+					CType(LV_SelviLors.Items(0), BVItem).Predeterminado = True
 				End If
 			End If
 		End If

@@ -288,8 +288,7 @@ Public Class IniData
                     Next
                     ' The Decimal constructor throws unless it gets exactly four parts with
                     ' valid flags. Any such failure falls through to the default.
-                    Dim dValue As Decimal = New Decimal(Values)
-                    Return dValue
+                    Return New Decimal(Values)
                 End If
             Catch ex As Exception
                 Return ValorPorDefecto

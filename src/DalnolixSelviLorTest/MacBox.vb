@@ -356,7 +356,7 @@ Public Class MacBox
                 If Key = Keys.V Then Return True
                 If Key = Keys.X Then Return True
             End If
-            Select Case CType(Key, Keys)
+            Select Case Key
                 Case Keys.A : Return True
                 Case Keys.B : Return True
                 Case Keys.C : Return True
