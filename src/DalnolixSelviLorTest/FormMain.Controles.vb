@@ -1,18 +1,7 @@
-Imports BV.Common.Diagnostics.TraceHelper
-
 Imports System
 Imports System.Drawing.Printing
 Imports System.Xml.Serialization
-Imports BV.Common.Diagnostics
-Imports BV.DiagramasEditables
-Imports BV.Printing.Common
-Imports BV.Printing.Imaging
-Imports BV.Test.Entitys
 Imports System.Data.SqlClient
-Imports Dalnolix.SelviLor.Test.BL
-Imports BV.Service
-Imports BV.Service.Common
-Imports BV.TimeWaveForm
 Imports System.Data.SqlTypes
 Imports System.Data.OleDb
 

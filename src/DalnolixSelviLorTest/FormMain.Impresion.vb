@@ -1,10 +1,6 @@
 Imports Dalnolix.ImpresiondeDocumentos
 Imports System.Drawing.Drawing2D
 Imports System.Drawing.Printing
-Imports Dalnolix.SelviLor.Entity
-Imports Dalnolix.SelviLor.Service
-Imports Dalnolix.SelviLor.Client
-Imports Dalnolix.SelviLor.Entity.Serializacion
 
 Partial Public Class FormMain
     Inherits System.Windows.Forms.Form

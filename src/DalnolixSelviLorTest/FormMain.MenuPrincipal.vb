@@ -1,7 +1,5 @@
 Option Strict Off
 Option Explicit On 
-Imports Dalnolix.SelviLor.Test.Entitys.Vibraciones
-Imports CYSANEX.Test.DAL.Entidades.Vibraciones
 Imports System.IO.File
 
 

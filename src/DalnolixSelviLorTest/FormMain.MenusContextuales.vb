@@ -2,7 +2,6 @@ Option Strict Off
 Option Explicit On
 
 Imports Dalnolix.SelviLor
-Imports Dalnolix.Utiles
 Imports System.Drawing.Printing
 Imports System.IO.Path
 

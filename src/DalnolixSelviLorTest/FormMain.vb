@@ -1,16 +1,9 @@
-Imports Dalnolix.SelviLor.Test.Frm
-Imports Dalnolix.SelviLor.Test.Utilidades
 Imports Dalnolix.SelviLor.Test.Entitys
 Imports Dalnolix.SelviLor.Test.Entitys.Enums
 Imports System.IO.Ports
-Imports BV.TimeData.Client
-Imports BV.TimeData.Common
-Imports BV.TimeData.Processor
 Imports System.ComponentModel
-Imports Dalnolix.SelviLor.Test.Entitys.Calibracion
 Imports Dalnolix.ImpresiondeDocumentos
 Imports Dalnolix.ImpresiondeDocumentos.Documento
-Imports BV.TimeData.Processor.Local
 
 
 Partial Public Class FormMain
