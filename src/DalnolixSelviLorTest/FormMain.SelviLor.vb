@@ -308,13 +308,13 @@ Partial Public Class FormMain
     Private Sub B_MedirStop_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles B_MedirStop.Click
         Me.BVSer.FDOStop()
     End Sub
-    Private Sub BVSer_DOnFdoFinish(ByVal FdoOk As Boolean) Handles BVSer.OnFdoFinish
+    Private Sub BVSer_OnFdoFinish(ByVal FdoOk As Boolean) Handles BVSer.OnFdoFinish
         Try
-            Invoke(New DOnFdoFinish(AddressOf BVSer_OnFdoFinish), New Object() {FdoOk})
+            Invoke(New DOnFdoFinish(AddressOf BVSer_DOnFdoFinish), New Object() {FdoOk})
         Catch ex As Exception
         End Try
     End Sub
-    Private Sub BVSer_OnFdoFinish(ByVal FdoOk As Boolean)
+    Private Sub BVSer_DOnFdoFinish(ByVal FdoOk As Boolean)
         Dim Leyenda As String
         Dim Overload As Boolean
         Dim UnidadY As String
