@@ -58,16 +58,16 @@ Partial Public Class FormMain
         ' The waveform panel keeps the fraction m_REsp of the height left after the splitter and a
         ' 4 px margin. With a height of 504, a splitter of 4 and a ratio of 0.5, the panel gets
         ' 248.
-        Me.P_Fdo.Size = New System.Drawing.Size(Me.P_Medicion.Width, m_REsp * (Me.P_Medicion.Height - Me.S_Vertical.Height - 4S))
+        Me.P_Fdo.Size = New System.Drawing.Size(Me.P_Medicion.Width, m_REsp * (Me.P_Medicion.Height - Me.S_Vertical.Height - 4))
     End Sub
     Private Sub S_Vertical_SplitterMoved(ByVal sender As Object, ByVal e As SplitterEventArgs) Handles S_Vertical.SplitterMoved
         ' The ratio is recomputed from the user's drag so later resizes keep the same proportion.
-        m_REsp = Me.P_Fdo.Height / (Me.P_Medicion.Height - Me.S_Vertical.Height - 4S)
+        m_REsp = Me.P_Fdo.Height / (Me.P_Medicion.Height - Me.S_Vertical.Height - 4)
     End Sub
     Private Sub S_Vertical_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles S_Vertical.DoubleClick
         ' Double-clicking the splitter restores an even split.
         m_REsp = 0.5!
-        Me.P_Fdo.Size = New System.Drawing.Size(Me.P_Medicion.Width, m_REsp * (Me.P_Medicion.Height - Me.S_Vertical.Height - 4S))
+        Me.P_Fdo.Size = New System.Drawing.Size(Me.P_Medicion.Width, m_REsp * (Me.P_Medicion.Height - Me.S_Vertical.Height - 4))
     End Sub
 #End Region
 
@@ -225,9 +225,9 @@ Partial Public Class FormMain
         ' Formats the low 48 bits as six colon-separated byte pairs, high nibble first. Each Hex
         ' call gets one nibble, so leading zeros are kept. For example, &H0123456789AB gives
         ' "01:23:45:67:89:AB". Bits above 47 are ignored.
-        Return Hex((Value >> 44&) And 15) & Hex((Value >> 40&) And 15) & ":" & Hex((Value >> 36&) And 15) & Hex((Value >> 32&) And 15) & _
-                ":" & Hex((Value >> 28&) And 15) & Hex((Value >> 24&) And 15) & ":" & Hex((Value >> 20&) And 15) & Hex((Value >> 16&) And 15) & _
-                ":" & Hex((Value >> 12&) And 15) & Hex((Value >> 8&) And 15) & ":" & Hex((Value >> 4&) And 15) & Hex(Value And 15)
+        Return Hex((Value >> 44) And 15) & Hex((Value >> 40) And 15) & ":" & Hex((Value >> 36) And 15) & Hex((Value >> 32) And 15) & _
+                ":" & Hex((Value >> 28) And 15) & Hex((Value >> 24) And 15) & ":" & Hex((Value >> 20) And 15) & Hex((Value >> 16) And 15) & _
+                ":" & Hex((Value >> 12) And 15) & Hex((Value >> 8) And 15) & ":" & Hex((Value >> 4) And 15) & Hex(Value And 15)
 
     End Function
 #End Region
@@ -347,7 +347,7 @@ Partial Public Class FormMain
         ' When no samples come back, nothing is drawn and no further measurement is requested.
         If Not Muestras Is Nothing Then
             ' Averaging is requested only when more than one measurement per run is configured.
-            MostrarEspectro(Muestras, m_Fs, Leyenda, UnidadY, Ventana, Me.NB_Promedios.Value > 1S)
+            MostrarEspectro(Muestras, m_Fs, Leyenda, UnidadY, Ventana, Me.NB_Promedios.Value > 1)
             MostrarFdo(Muestras, m_Fs, Leyenda, UnidadY, ValorCt)
             ' The next measurement is requested after the current block is drawn. The controls
             ' stay locked while m_NumProm is below NB_Promedios.
@@ -409,17 +409,17 @@ Partial Public Class FormMain
         ' Select Case on a Single compares exactly, so any value outside the listed rates falls
         ' through to Fs_375.
         Select Case Value
-            Case 24000S
+            Case 24000
                 Return Fs.Fs_24k
-            Case 12000S
+            Case 12000
                 Return Fs.Fs_12k
-            Case 6000S
+            Case 6000
                 Return Fs.Fs_6k
-            Case 3000S
+            Case 3000
                 Return Fs.Fs_3k
-            Case 1500S
+            Case 1500
                 Return Fs.Fs_1k5
-            Case 750S
+            Case 750
                 Return Fs.Fs_750
             Case Else
                 Return Fs.Fs_375
@@ -442,15 +442,15 @@ Partial Public Class FormMain
     Private Sub BVSer_DOnSensorStatus(ByVal Pol1 As Single, ByVal Pol2 As Single, ByVal Pol3 As Single)
         Me.L_Pol1.Text = Pol1.ToString("F1") & " V"
         ' Polarisation voltage is acceptable from 8 V to 16 V. Only channel 1 is checked.
-        If Pol1 < 8S Or Pol1 > 16S Then
+        If Pol1 < 8 Or Pol1 > 16 Then
             ' The visibility test prevents resizing the group box on every status update.
             If Me.L_FallaSensor.Visible = False Then
-                Me.GB_Sensores.Size = New System.Drawing.Size(Me.GB_Sensores.Width, 64S)
+                Me.GB_Sensores.Size = New System.Drawing.Size(Me.GB_Sensores.Width, 64)
                 Me.L_FallaSensor.Show()
             End If
         Else
             If Me.L_FallaSensor.Visible = True Then
-                Me.GB_Sensores.Size = New System.Drawing.Size(Me.GB_Sensores.Width, 40S)
+                Me.GB_Sensores.Size = New System.Drawing.Size(Me.GB_Sensores.Width, 40)
                 Me.L_FallaSensor.Hide()
             End If
         End If
@@ -458,7 +458,7 @@ Partial Public Class FormMain
     Private Sub CB_Anl_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CB_Anl.SelectedIndexChanged
         ' Index 0 selects analysis by maximum frequency and number of lines. Index 1 selects
         ' analysis by sample rate and sample count.
-        If Me.CB_Anl.SelectedIndex = 0S Then
+        If Me.CB_Anl.SelectedIndex = 0 Then
             L_FMax.Show()
             Me.CB_FMax.Show()
             Me.L_Lineas.Show()
@@ -467,7 +467,7 @@ Partial Public Class FormMain
             Me.CB_Fs.Hide()
             Me.L_CantMuestras.Hide()
             Me.NB_Muestras.Hide()
-        ElseIf Me.CB_Anl.SelectedIndex = 1S Then
+        ElseIf Me.CB_Anl.SelectedIndex = 1 Then
             Me.L_Fs.Show()
             Me.CB_Fs.Show()
             Me.L_CantMuestras.Show()
@@ -493,11 +493,11 @@ Partial Public Class FormMain
             Me.BVSer.VelFl = CFG.VelFMin
             ' The velocity integration frequency is a tenth of the minimum frequency, so 10 gives
             ' 1.
-            Me.BVSer.VelFint = CFG.VelFMin / 10S
+            Me.BVSer.VelFint = CFG.VelFMin / 10
             Me.BVSer.EnvFl = CFG.EnvFInf
             Me.BVSer.EnvFh = CFG.EnvFSup
             ' The envelope time constant is 1000 divided by the lower band edge, so 500 gives 2.
-            Me.BVSer.EnvTa = 1000S / CFG.EnvFInf
+            Me.BVSer.EnvTa = 1000 / CFG.EnvFInf
             Me.Cursor = Cursors.WaitCursor
             ' The wait cursor covers the synchronous configuration call.
             Dim Config As Boolean = Me.BVSer.MedConfig()
@@ -519,7 +519,7 @@ Partial Public Class FormMain
         ' The capture length in seconds is samples divided by rate, so 8192 samples at 24000 gives
         ' about 0.341 s. The X range is set to this before the axes are fitted.
         Me.DFdo.Intervalo = X.Length / Me.DFdo.Fs
-        Me.DFdo.Xmin = 0S
+        Me.DFdo.Xmin = 0
         Me.DFdo.Xmax = Me.DFdo.Intervalo
         Me.DFdo.AjustarEjeX()
         Me.DFdo.AjustarEjeY()
