@@ -124,8 +124,8 @@ Partial Public Class FormMain
                 ' Fits the logo into a 256 by 60 box and keeps its aspect ratio; the larger ratio
                 ' decides which side is pinned. For example, 512x60 gives ratios 2 and 1, so the
                 ' logo is drawn at 256x30.
-                Dim Escala As Single = CSng(m_Enc.Logo.Width / 256)
-                Dim Escala2 As Single = CSng(m_Enc.Logo.Height / 60)
+                Dim Escala As Single = CSng(m_Enc.Logo.Width / MAX_LOGO_WIDTH)
+                Dim Escala2 As Single = CSng(m_Enc.Logo.Height / MAX_LOGO_HEIGHT)
                 Dim Rlogo As RectangleF
 
                 ' When both ratios are at most 1 the logo already fits, and it is drawn at its own
@@ -134,10 +134,10 @@ Partial Public Class FormMain
                     Rlogo.Width = m_Enc.Logo.Width
                     Rlogo.Height = m_Enc.Logo.Height
                 ElseIf Escala >= Escala2 Then
-                    Rlogo.Width = 256
+                    Rlogo.Width = MAX_LOGO_WIDTH
                     Rlogo.Height = m_Enc.Logo.Height / Escala
                 Else
-                    Rlogo.Height = 60
+                    Rlogo.Height = MAX_LOGO_HEIGHT
                     Rlogo.Width = m_Enc.Logo.Width / Escala2
                 End If
                 Rlogo.X = m_R.X
