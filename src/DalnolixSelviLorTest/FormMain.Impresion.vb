@@ -170,32 +170,32 @@ Partial Public Class FormMain
             If CampoPresente(m_Enc.Linea1) Then
                 Dim RL1 As New RectangleF(X, Y, SizeDatos.Width, G.MeasureString(m_Enc.Linea1, m_Fs).Height)
                 G.DrawString(m_Enc.Linea1, m_Fs, Brushes.Black, RL1, SF)
-                Y = CInt(Y + +RL1.Height)
+                Y = CInt(Y + RL1.Height)
             End If
             If CampoPresente(m_Enc.Linea2) Then
                 Dim RL2 As New RectangleF(X, Y, SizeDatos.Width, G.MeasureString(m_Enc.Linea2, m_Fs).Height)
                 G.DrawString(m_Enc.Linea2, m_Fs, Brushes.Black, RL2, SF)
-                Y = CInt(Y + +RL2.Height)
+                Y = CInt(Y + RL2.Height)
             End If
             If CampoPresente(m_Enc.Linea3) Then
                 Dim RL3 As New RectangleF(X, Y, SizeDatos.Width, G.MeasureString(m_Enc.Linea3, m_Fs).Height)
                 G.DrawString(m_Enc.Linea3, m_Fs, Brushes.Black, RL3, SF)
-                Y = CInt(Y + +RL3.Height)
+                Y = CInt(Y + RL3.Height)
             End If
             If CampoPresente(m_Enc.Linea4) Then
                 Dim RL4 As New RectangleF(X, Y, SizeDatos.Width, G.MeasureString(m_Enc.Linea4, m_Fs).Height)
                 G.DrawString(m_Enc.Linea4, m_Fs, Brushes.Black, RL4, SF)
-                Y = CInt(Y + +RL4.Height)
+                Y = CInt(Y + RL4.Height)
             End If
             If CampoPresente(m_Enc.Linea5) Then
                 Dim RL5 As New RectangleF(X, Y, SizeDatos.Width, G.MeasureString(m_Enc.Linea5, m_Fs).Height)
                 G.DrawString(m_Enc.Linea5, m_Fs, Brushes.Black, RL5, SF)
-                Y = CInt(Y + +RL5.Height)
+                Y = CInt(Y + RL5.Height)
             End If
             If CampoPresente(m_Enc.Linea6) Then
                 Dim RL6 As New RectangleF(X, Y, SizeDatos.Width, G.MeasureString(m_Enc.Linea6, m_Fs).Height)
                 G.DrawString(m_Enc.Linea6, m_Fs, Brushes.Black, RL6, SF)
-                Y = CInt(Y + +RL6.Height)
+                Y = CInt(Y + RL6.Height)
             End If
 
             ' The 3-unit rule along the bottom edge separates the header from the body.
