@@ -219,7 +219,7 @@ Partial Public Class FormMain
             ' lines are taken as they are, and the label uses the singular form.
             If m_NumProm = 0 Then
                 DEsp.Lineas = Lineas
-                L_Esp.Text = " ESPECTRO " & CInt(m_NumProm + 1) & " promedio"
+                L_Esp.Text = " ESPECTRO " & (m_NumProm + 1) & " promedio"
             Else
                 ' The running average is sized from the displayed spectrum, so each new
                 ' spectrum must have at least as many lines as the one already shown. This
@@ -234,7 +234,7 @@ Partial Public Class FormMain
                     L(i) = (DEsp.Lineas(i) * m_NumProm + Lineas(i)) / (m_NumProm + 1)
                 Next
                 DEsp.Lineas = L
-                L_Esp.Text = " ESPECTRO " & CInt(m_NumProm + 1) & " promedios"
+                L_Esp.Text = " ESPECTRO " & (m_NumProm + 1) & " promedios"
             End If
         Else 'No estoy promediando
             DEsp.Lineas = Lineas
