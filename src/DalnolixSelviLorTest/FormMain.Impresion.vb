@@ -254,8 +254,8 @@ Partial Public Class FormMain
         ''' Keep both in step.
         ''' </summary>
         Public Function GetSize(ByVal TamañoMaximo As System.Drawing.Size, ByVal G As System.Drawing.Graphics) As System.Drawing.Size Implements I_Region.GetSize
-            Dim MaxWidth As Single = TamañoMaximo.Width * _Margen
-            Dim LineLength As Integer = CInt(TamañoMaximo.Width - MaxWidth)
+            Dim Sangria As Single = TamañoMaximo.Width * _Margen
+            Dim LineLength As Integer = CInt(TamañoMaximo.Width - Sangria)
             ' The title height plus the font's Size, which serves as the gap before the text.
             Dim AltoLineaTits As Single = G.MeasureString(_Titulo, _FTit, TamañoMaximo.Width).Height + _FTit.Size
             ' The text wraps at the indented width, so it can need more lines than it would at
@@ -272,13 +272,13 @@ Partial Public Class FormMain
             Dim Reg As New Region(_R)
             G.Clip = Reg
             Reg.Dispose()
-            Dim MaxWidth As Single = _R.Width * _Margen
-            Dim LineLength As Single = _R.Width - MaxWidth
+            Dim Sangria As Single = _R.Width * _Margen
+            Dim LineLength As Single = _R.Width - Sangria
             ' Same formulas as GetSize, applied to the rectangle actually assigned.
             Dim AltoLineaTits As Single = G.MeasureString(_Titulo, _FTit, CInt(_R.Width)).Height + _FTit.Size
             Dim AltoLineaTextos As Single = G.MeasureString(_Texto, _FTex, CInt(LineLength)).Height
             Dim RTit As RectangleF = New RectangleF(_R.X, _R.Y, _R.Width, AltoLineaTits)
-            Dim RTex As RectangleF = New RectangleF(_R.X + MaxWidth, RTit.Bottom, LineLength, AltoLineaTextos)
+            Dim RTex As RectangleF = New RectangleF(_R.X + Sangria, RTit.Bottom, LineLength, AltoLineaTextos)
 
             G.DrawString(_Titulo, _FTit, Brushes.Black, RTit)
             G.DrawString(_Texto, _FTex, Brushes.Black, RTex)
