@@ -1,5 +1,4 @@
 Imports Dalnolix.SelviLor
-Imports BV.Service
 
 Public Class BVTestService
 

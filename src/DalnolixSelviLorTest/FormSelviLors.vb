@@ -1,8 +1,6 @@
 Option Explicit On
 Option Strict On
 
-Imports BV.Service
-
 Public Class FormSelviLors
 
 #Region ": Control dinámico"
