@@ -5,8 +5,8 @@ using System.Runtime.InteropServices;
 /// Link to the SelviLor: Bluetooth search, the RFCOMM connection and the frames that read and
 /// write its memory.
 ///
-/// Protocol between RwmReadFrame/RwmWriteFrame and the SelviLor. Every frame fits the RWM's 2048-byte buffer; numbers
-/// are little-endian except the samples.
+/// Protocol between RwmReadFrame/RwmWriteFrame and the SelviLor. Every frame fits the RWM's
+/// 2048-byte buffer; numbers are little-endian except the samples.
 ///   request: command (1 byte, 'R' read or 'W' write), address (4 bytes), n (2 bytes), and for 'W'
 ///            the n data bytes (n at most 2041).
 ///   answer:  status (1 byte, 0 done; 1 bad address or length, 2 register not writable, 3 capture

@@ -48,9 +48,10 @@ internal struct GFDOConfig
 }
 
 /// <summary>
-/// Read/write manager of one link: the 2048-byte frame buffer that RwmReadFrame and RwmWriteFrame build and receive
-/// their frames in, the socket and the lock that keeps one transfer whole. The lock slot holds only
-/// what InitializeCriticalSection keeps there (28 bytes). 2080 bytes.
+/// Read/write manager of one link: the 2048-byte frame buffer that RwmReadFrame and
+/// RwmWriteFrame build and receive their frames in, the socket and the lock that keeps one
+/// transfer whole. The lock slot holds only what InitializeCriticalSection keeps there (28
+/// bytes). 2080 bytes.
 /// </summary>
 [StructLayout(LayoutKind.Explicit, Size = 2080)]
 internal unsafe struct RWM
